@@ -74,11 +74,11 @@ namespace ResultWriter
                 hasChanged.InnerText = "true";
             }
 
-            // A Counter reading falls through both cases, so its Value element stays empty and
-            // neither ValueI nor ValueF is written.
+            // A Counter reading is a difference-mode integer, so it writes ValueI like Integer.
             switch (Type)
             {
                 case ResultType.Integer:
+                case ResultType.Counter:
                     value.InnerText = ValueI.ToString();
                     break;
 
