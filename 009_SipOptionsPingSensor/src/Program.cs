@@ -152,8 +152,8 @@ namespace SipOptionsPingSensor
             if (error_msg != string.Empty)
             {
                 // Errors are written as <prtg> XML on stdout, the same format the monitor reads
-                // for results.
-                Console.WriteLine("<prtg>" + Environment.NewLine + "<error>1</error>" + Environment.NewLine + "<text>" + error_msg + "</text>" + Environment.NewLine + "</prtg>");
+                // for results; the text is escaped, since the messages name "-port=<value>".
+                Console.WriteLine("<prtg>" + Environment.NewLine + "<error>1</error>" + Environment.NewLine + "<text>" + System.Security.SecurityElement.Escape(error_msg) + "</text>" + Environment.NewLine + "</prtg>");
                 Environment.Exit(1);
             }
 
