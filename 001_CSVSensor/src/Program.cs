@@ -121,10 +121,10 @@ namespace CSVSensor
             Console.WriteLine("<prtg>");
 
             // The column split point is taken from the header line. Rows are expected to start at
-            // index 3, after a blank line, the header and a dash rule. The loop leaves out the
-            // last three lines.
+            // index 3, after a blank line, the header and a dash rule, and end at the first blank
+            // line (Windows PowerShell puts three blank lines after them, PowerShell 7 two).
             var start = list[1].IndexOf("FriendlyVolumeName");
-            for (var i = 3; i < list.Count() - 3; i++)
+            for (var i = 3; i < list.Count() && !string.IsNullOrWhiteSpace(list[i]); i++)
             {
                 // Text left of the FriendlyVolumeName column is the Name column, written as
                 // <server>.
@@ -144,19 +144,21 @@ namespace CSVSensor
         {
             // Server and Instance are passed through quoteArgument so each stays a single literal
             // inside the script. An absent value becomes ''.
-            var volumes = runRequest("Import-Module FailoverClusters;Get-ClusterSharedVolume " + quoteArgument(Config.Config.Instance["Server"]) + " | select -Expand SharedVolumeInfo | Where-Object {$_.FriendlyVolumeName -eq " + quoteArgument(Config.Config.Instance["Instance"]) + "} | select -Expand Partition | fl Size, FreeSpace");
+            var volumes = runRequest("Import-Module FailoverClusters;Get-ClusterSharedVolume " + quoteArgument(Config.Config.Instance["Server"]) + " | select -Expand SharedVolumeInfo | Where-Object {$_.FriendlyVolumeName -eq " + quoteArgument(Config.Config.Instance["Instance"]) + "} | select -Expand Partition | fl Size, FreeSpace")
+                // Blank lines are dropped: Windows PowerShell puts two before the list, PowerShell 7 one.
+                .Where(line => line.Trim().Length > 0).ToArray();
 
             Console.OutputEncoding = Encoding.UTF8;
-            if (volumes.Count() < 4)
+            if (volumes.Count() < 2)
                 throw new Exception(String.Format("Could not retrieve data for cluster shared volume {0}.", Config.Config.Instance["Instance"]));
             long size;
             long freeSpace;
             // Takes the text after the first ':'. The default Int64 parse allows the surrounding
             // spaces.
-            if (!Int64.TryParse(volumes[2].Substring(volumes[2].IndexOf(':') + 1), out size))
-                throw new Exception((volumes[2].Substring(volumes[2].IndexOf(':') + 1)) + "is not an integer");
-            if (!Int64.TryParse(volumes[3].Substring(volumes[3].IndexOf(':') + 1), out freeSpace))
-                throw new Exception((volumes[3].Substring(volumes[3].IndexOf(':') + 1)) + "is not an integer");
+            if (!Int64.TryParse(volumes[0].Substring(volumes[0].IndexOf(':') + 1), out size))
+                throw new Exception((volumes[0].Substring(volumes[0].IndexOf(':') + 1)) + "is not an integer");
+            if (!Int64.TryParse(volumes[1].Substring(volumes[1].IndexOf(':') + 1), out freeSpace))
+                throw new Exception((volumes[1].Substring(volumes[1].IndexOf(':') + 1)) + "is not an integer");
             Console.WriteLine("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
             Console.WriteLine("<prtg>");
             Console.WriteLine("  <result>");
@@ -221,8 +223,8 @@ namespace CSVSensor
             }
             
 
-            // CRLF is first folded to CR so that both line endings split the same way.
-            return results[0].ToString().Replace("\r\n", "\r").Split('\r');
+            // CRLF is first folded to CR so that CRLF and LF (PowerShell 7) split the same way.
+            return results[0].ToString().Replace("\r\n", "\r").Split('\r', '\n');
         }
 
         private static SecureString createPassword(string strPassword){
