@@ -82,18 +82,19 @@ Module PrintQueueChecker
             If lsArg.Length() > 3 Then
                 Select Case lsArg.Substring(0, 3)
                     Case "/CN", "/cn"
-                        psConnectionString = lsArg.Substring(3)
+                        psConnectionString = lsArg.Substring(4)
                     Case "/SL", "/sl"
                         psLogFile = lsArg.Substring(3)
                     Case "/PS", "/ps"
-                        psPrintServer = lsArg.Substring(3)
-                        psPrintServerName = lsArg.Substring(3)
+                        ' The value follows the "=" (or ":") after the option's name.
+                        psPrintServer = lsArg.Substring(4)
+                        psPrintServerName = lsArg.Substring(4)
                         'psPrintServer needs to be preceeded with \\ check done below
                     Case "/PQ", "/pq"
-                        psPrintQueue = lsArg.Substring(3)
+                        psPrintQueue = lsArg.Substring(4)
                     Case "/MO", "/mo"
-                        If IsNumeric(lsArg.Substring(3)) Then
-                            piMinutesOffline = CInt(lsArg.Substring(3))
+                        If IsNumeric(lsArg.Substring(4)) Then
+                            piMinutesOffline = CInt(lsArg.Substring(4))
                         End If
                 End Select
             End If
@@ -101,7 +102,7 @@ Module PrintQueueChecker
             If lsArg.Length > 4 Then
 
                 Select Case lsArg.Substring(0, 4)
-                    Case "/EL", "/el"
+                    Case "/EL=", "/el="
                         Dim lsErrorList As String = lsArg.Substring(4)
                         Dim laErrorCodeSeverity() As String = lsErrorList.Split(","c)
                         Dim liValue As Integer
