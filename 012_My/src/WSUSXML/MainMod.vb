@@ -89,11 +89,46 @@ Module MainMod
         Return False
     End Function
 
+    ''' <summary>
+    ''' Writes each WSUS statistic that addchannel lets through as a channel, numbered as the
+    ''' statistics of the WSUS report: 0 the computers that have not reported for _days days, 1 to
+    ''' 17 the server's status counts, 18 the updates never approved that a computer still needs.
+    ''' </summary>
+    Private Sub GetValue()
+        Dim updateServer As IUpdateServer = AdminProxy.GetUpdateServer(_server, _ssl, _port)
+        Dim status As UpdateServerStatus = updateServer.GetStatus()
+
+        ' A computer last synced _days days ago or earlier counts as unreporting.
+        Dim unreporting As Integer = 0
+        For Each computer As IComputerTarget In updateServer.GetComputerTargets()
+            If (DateTime.Now - computer.LastSyncTime).TotalDays >= _days Then unreporting += 1
+        Next
+
+        Dim scope As New UpdateScope()
+        scope.ApprovedStates = ApprovedStates.NotApproved
+        Dim neverApproved As Integer = 0
+        For Each update As IUpdateSummary In updateServer.GetSummariesPerUpdate(scope, New ComputerTargetScope())
+            If update.NotInstalledCount > 0 Then neverApproved += 1
+        Next
+
+        Dim names() As String = {String.Format("Computers Unreporting since ({0} Days)", _days), "Updates Approved For Installation", "Computers Up to date", "Computers Registered", "Computers That Need Updates", "Computers With Updates Errors", "Critical Or Security Updates Not Approved For Install", "Declined Updates", "Expired Updates", "Not Approved Update Count", "Updates", "Updates Needed By Computers", "Updates Needing Files", "Updates Up To Date", "Updates With Client Errors", "Updates With Revision Approvals Changed After Update Revision", "Updates With Stale Update Approvals", "Updates With Server Errors", "Updates Never Approved"}
+        Dim values() As Integer = {unreporting, status.ApprovedUpdateCount, status.ComputersUpToDateCount, status.ComputerTargetCount, status.ComputerTargetsNeedingUpdatesCount, status.ComputerTargetsWithUpdateErrorsCount, status.CriticalOrSecurityUpdatesNotApprovedForInstallCount, status.DeclinedUpdateCount, status.ExpiredUpdateCount, status.NotApprovedUpdateCount, status.UpdateCount, status.UpdatesNeededByComputersCount, status.UpdatesNeedingFilesCount, status.UpdatesUpToDateCount, status.UpdatesWithClientErrorsCount, status.UpdatesWithServerErrorsCount, status.UpdatesWithStaleUpdateApprovalsCount, status.UpdatesWithServerErrorsCount, neverApproved}
+
+        For index As Integer = 0 To names.Length - 1
+            If addchannel(index) Then
+                XML.AddValue(names(index), values(index).ToString(), True, XMLReturn.eUnit.Count, XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No)
+            End If
+        Next
+        XML.SetText(String.Format("WSUS statistics of {0}", _server))
+        XML.WriteValues()
+    End Sub
+
     Private Function ResolveEventHandler(ByVal sender As Object, ByVal args As System.ResolveEventArgs) As Assembly
         For Each refAssemblyName In Assembly.GetExecutingAssembly().GetReferencedAssemblies()
             ' Only assemblies this program references are redirected to the API folder. Any other
             ' name returns Nothing, so normal load failure applies.
-            If Path.GetFileNameWithoutExtension(args.Name) = refAssemblyName.Name Then
+            ' The simple name of the assembly asked for, without its version and key.
+            If New AssemblyName(args.Name).Name = refAssemblyName.Name Then
                 Dim apiDir = Path.Combine(My.Computer.FileSystem.SpecialDirectories.ProgramFiles, "Update Services\Api")
                 ' This exception is caught in Main and reported as AdminConsoleNotInstalled.
                 If Directory.Exists(apiDir) = False Then Throw New System.IO.FileNotFoundException(AdminConsoleNotInstalled)
