@@ -579,7 +579,7 @@ namespace SQLSensorAdv
 
                     if (!kerberos)
                     {
-                        ncsb.UserName = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        ncsb.Username = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
                         ncsb.Add("Password", dPass);
                     }
                     ida = new NpgsqlDataAdapter();
