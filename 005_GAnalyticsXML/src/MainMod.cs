@@ -136,13 +136,13 @@ namespace GAnalyticsXML
 			string url;
 			if (_listIDs)
 			{
-				url = "https://www.googleapis.com/analytics/v3/management/accounts/~all/webproperties/~all/profiles";
+				url = My.MySettings.Default.ApiAddress + "management/accounts/~all/webproperties/~all/profiles";
 				if (!_runByService)
 					Console.WriteLine("Sending request");
 			}
 			else
 			{
-				url = "https://www.googleapis.com/analytics/v3/data/ga";
+				url = My.MySettings.Default.ApiAddress + "data/ga";
 				url += "?ids=" + HttpUtility.UrlEncode(string.Format("ga:{0}", _profileID));
 				// The range ends yesterday and spans _days whole days. With _days = 7 it runs from
 				// 7 days ago to yesterday, by local date.

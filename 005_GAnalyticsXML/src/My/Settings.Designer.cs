@@ -24,6 +24,32 @@ namespace GAnalyticsXML.My
                 return defaultInstance;
             }
         }
+
+        /// <summary>
+        /// The address the API's requests start with.
+        /// </summary>
+        [ApplicationScopedSetting()]
+        [DefaultSettingValue("https://www.googleapis.com/analytics/v3/")]
+        public string ApiAddress
+        {
+            get
+            {
+                return ((string)(this["ApiAddress"]));
+            }
+        }
+
+        /// <summary>
+        /// The address that signs in with the user name and password.
+        /// </summary>
+        [ApplicationScopedSetting()]
+        [DefaultSettingValue("https://www.google.com/accounts/ClientLogin")]
+        public string SignInAddress
+        {
+            get
+            {
+                return ((string)(this["SignInAddress"]));
+            }
+        }
     }
 }
 
