@@ -33,8 +33,7 @@ Public Class EmailRoundTripPopTests
     Public Sub SecondRunStopsAtTheRefusedUnlock()
         File.WriteAllText(StateFile, "6f1c2a9e-0d7b-4c55-9a61-3f2e8b7d4c10")
         Dim run = Me.Run(Environment.GetEnvironmentVariable("SMTP_PORT"))
-        Assert.Equal(2, run.Item1)
-        Assert.Equal("The component is locked: the unlock code was refused.", XDocument.Parse(run.Item2).Root.Element("text").Value)
+        Assert.Equal("The component is locked: the unlock code was refused.", Sensor.ErrorText(run))
         Assert.Equal("6f1c2a9e-0d7b-4c55-9a61-3f2e8b7d4c10", File.ReadAllText(StateFile))
         File.Delete(StateFile)
     End Sub

@@ -2,7 +2,7 @@ Public Class PrintQueueMonitorTests
     Implements IDisposable
 
     Private ReadOnly Program As String = Sensor.ProgramPath("007_PrintQueueMonitor/src", "PrintQueueMonitor.exe")
-    Private ReadOnly Hosts As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hosts-" & Guid.NewGuid().ToString("N"))).FullName
+    Private ReadOnly Hosts As String = Sensor.NewHosts()
 
     Public Sub New()
         Dim printers = Directory.CreateDirectory(Path.Combine(Hosts, "localhost", "printers")).FullName
@@ -16,7 +16,7 @@ Public Class PrintQueueMonitorTests
     End Sub
 
     Private Function Run(ParamArray arguments As String()) As Tuple(Of Integer, String)
-        Return Sensor.Run(Program, arguments, New Dictionary(Of String, String) From {{"WINDOWS_HOSTS", Hosts}})
+        Return Sensor.RunOn(Hosts, Program, arguments)
     End Function
 
     <Fact>

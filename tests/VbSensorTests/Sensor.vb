@@ -47,6 +47,28 @@ Public Module Sensor
     End Function
 
     ''' <summary>
+    ''' A new empty folder for the Windows host stand-in's machines (WINDOWS_HOSTS).
+    ''' </summary>
+    Public Function NewHosts() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hosts-" & Guid.NewGuid().ToString("N"))).FullName
+    End Function
+
+    ''' <summary>
+    ''' Runs the program with WINDOWS_HOSTS set to the machines' folder.
+    ''' </summary>
+    Public Function RunOn(hosts As String, program As String, arguments As IEnumerable(Of String)) As Tuple(Of Integer, String)
+        Return Run(program, arguments, New Dictionary(Of String, String) From {{"WINDOWS_HOSTS", hosts}})
+    End Function
+
+    ''' <summary>
+    ''' The text of the error document a run printed; the run must have ended with exit code 2.
+    ''' </summary>
+    Public Function ErrorText(run As Tuple(Of Integer, String)) As String
+        Assert.Equal(2, run.Item1)
+        Return XDocument.Parse(run.Item2).Root.Element("text").Value
+    End Function
+
+    ''' <summary>
     ''' The value of each result's channel in a result document.
     ''' </summary>
     Public Function Channels(output As String) As Dictionary(Of String, String)

@@ -2,7 +2,7 @@ Public Class WSUSXMLTests
     Implements IDisposable
 
     Private ReadOnly Program As String = Sensor.ProgramPath("012_My/src", "WSUSXML.exe")
-    Private ReadOnly Hosts As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hosts-" & Guid.NewGuid().ToString("N"))).FullName
+    Private ReadOnly Hosts As String = Sensor.NewHosts()
     ' Where WSUSXML loads the WSUS API from, as the admin console installs it.
     Private ReadOnly ApiFolder As String = Path.Combine(FileIO.SpecialDirectories.ProgramFiles, "Update Services", "Api")
 
@@ -22,13 +22,11 @@ Public Class WSUSXMLTests
     End Sub
 
     Private Function Run(ParamArray arguments As String()) As Tuple(Of Integer, String)
-        Return Sensor.Run(Program, arguments, New Dictionary(Of String, String) From {{"WINDOWS_HOSTS", Hosts}})
+        Return Sensor.RunOn(Hosts, Program, arguments)
     End Function
 
     Private Function ErrorText(ParamArray arguments As String()) As String
-        Dim run = Me.Run(arguments)
-        Assert.Equal(2, run.Item1)
-        Return XDocument.Parse(run.Item2).Root.Element("text").Value
+        Return Sensor.ErrorText(Run(arguments))
     End Function
 
     <Fact>
