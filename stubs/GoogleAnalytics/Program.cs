@@ -1,8 +1,9 @@
 // Stand-in for the analytics service (an outside server that can't be had here): a small HTTP server
 // on a loopback port for the sign-in with user name and password, the profile list and the data
 // query, which totals the asked metrics over the asked dates from a data file of daily figures
-// (CSV: profile,name,date, then one column a metric). Unknown metrics and profiles are answered in
-// the API's error form. Each request is printed as it comes.
+// (CSV: profile,name,date, then one column a metric), and the four ratio metrics worked out from
+// those totals. Unknown metrics and profiles are answered in the API's error form. Each request is
+// printed as it comes.
 // Usage: GoogleAnalytics.exe port datafile user password
 using System;
 using System.Collections.Generic;
@@ -19,6 +20,16 @@ class Program
     static readonly HashSet<string> tokens = new HashSet<string>();
     static string[] header;
     static List<string[]> rows;
+
+    // Metrics that the service works out from the totals over the asked dates: the first column's
+    // total times the factor, divided by the second column's total (0 when that is 0).
+    static readonly Dictionary<string, Tuple<string, string, double>> ratios = new Dictionary<string, Tuple<string, string, double>>(StringComparer.OrdinalIgnoreCase)
+    {
+        { "percentNewVisits", Tuple.Create("newVisits", "visits", 100.0) },
+        { "avgTimeOnSite", Tuple.Create("timeOnSite", "visits", 1.0) },
+        { "visitBounceRate", Tuple.Create("bounces", "visits", 100.0) },
+        { "pageviewsPerVisit", Tuple.Create("pageviews", "visits", 1.0) },
+    };
 
     static void Main(string[] args)
     {
@@ -81,7 +92,8 @@ class Program
     }
 
     /// <summary>
-    /// The sum of each asked metric over the profile's days from start-date to end-date.
+    /// The sum of each asked metric over the profile's days from start-date to end-date, or for a
+    /// ratio metric the ratio of two such sums.
     /// </summary>
     static string Totals(System.Collections.Specialized.NameValueCollection query, ref int status)
     {
@@ -94,17 +106,30 @@ class Program
         DateTime start = DateTime.ParseExact(query["start-date"], "yyyy-MM-dd", CultureInfo.InvariantCulture);
         DateTime end = DateTime.ParseExact(query["end-date"], "yyyy-MM-dd", CultureInfo.InvariantCulture);
         var days = rows.Where(r => r[0] == profile).Where(r => { var date = DateTime.ParseExact(r[2], "yyyy-MM-dd", CultureInfo.InvariantCulture); return date >= start && date <= end; }).ToList();
+        Func<string, long?> sum = name =>
+        {
+            int column = Array.FindIndex(header, h => string.Equals(h, name, StringComparison.OrdinalIgnoreCase));
+            return column < 3 ? (long?)null : days.Sum(r => long.Parse(r[column], CultureInfo.InvariantCulture));
+        };
         var totals = new List<string>();
         foreach (string metric in (query["metrics"] ?? "").Split(','))
         {
-            int column = Array.FindIndex(header, h => string.Equals("ga:" + h, metric, StringComparison.OrdinalIgnoreCase));
-            if (column < 3)
+            string name = metric.StartsWith("ga:") ? metric.Substring(3) : "";
+            Tuple<string, string, double> ratio;
+            double? total;
+            if (ratios.TryGetValue(name, out ratio))
+            {
+                long? part = sum(ratio.Item1), whole = sum(ratio.Item2);
+                total = part == null || whole == null ? null : whole == 0 ? 0 : (double?)part * ratio.Item3 / whole;
+            }
+            else
+                total = sum(name);
+            if (total == null)
             {
                 status = 400;
                 return Error(400, "Unknown metric(s): " + metric);
             }
-            long total = days.Sum(r => long.Parse(r[column], CultureInfo.InvariantCulture));
-            totals.Add(string.Format("\"{0}\":\"{1}\"", metric, total));
+            totals.Add(string.Format(CultureInfo.InvariantCulture, "\"{0}\":\"{1}\"", metric, total));
         }
         return "{\"kind\":\"analytics#gaData\",\"totalResults\":" + days.Count + ",\"totalsForAllResults\":{" + string.Join(",", totals) + "}}";
     }

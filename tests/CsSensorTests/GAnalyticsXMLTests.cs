@@ -30,11 +30,11 @@ namespace CsSensorTests
             string config = Program + ".config";
             File.WriteAllText(config, File.ReadAllText(config).Replace("https://www.googleapis.com/", "http://127.0.0.1:8086/").Replace("https://www.google.com/", "http://127.0.0.1:8086/"));
 
-            // Days 1 to 7 before today have 10 visits and 3 pageviews a day for each day back;
-            // today and day 8 have 1000, which no 7-day run may count.
+            // Days 1 to 7 before today have 10 visits, 3 pageviews, 8 visitors and 5 new visits a day
+            // for each day back; today and day 8 have 1000 of each, which no 7-day run may count.
             string data = Path.Combine(folder, "analytics.csv");
-            File.WriteAllLines(data, new[] { "profile,name,date,visits,pageviews" }.Concat(Enumerable.Range(0, 9).Select(k =>
-                string.Format("1001,www.example.org,{0:yyyy-MM-dd},{1},{2}", DateTime.Today.AddDays(-k), k % 8 == 0 ? 1000 : 10 * k, k % 8 == 0 ? 1000 : 3 * k))));
+            File.WriteAllLines(data, new[] { "profile,name,date,visits,pageviews,visitors,newVisits" }.Concat(Enumerable.Range(0, 9).Select(k =>
+                string.Format("1001,www.example.org,{0:yyyy-MM-dd},{1},{2},{3},{4}", DateTime.Today.AddDays(-k), k % 8 == 0 ? 1000 : 10 * k, k % 8 == 0 ? 1000 : 3 * k, k % 8 == 0 ? 1000 : 8 * k, k % 8 == 0 ? 1000 : 5 * k))));
 
             service = Sensor.Start(Sensor.ProgramPath("stubs/GoogleAnalytics", "GoogleAnalytics.exe"), new[] { "8086", data, "analyst@example.org", "secret" });
             var listening = new ManualResetEventSlim();
@@ -97,6 +97,10 @@ namespace CsSensorTests
 
             run = Run("-u=analyst@example.org", "-p=secret", "-id=1001", "-m=visits,pageviews", "-d=7", "-a");
             Assert.Equal(new[] { "40", "12" }, Sensor.Xml(run.Output).Elements("result").Select(r => r.Element("value").Value));
+
+            // Without -m: the default metrics, percentNewVisits worked out from the totals.
+            run = Run("-u=analyst@example.org", "-p=secret", "-id=1001", "-d=7");
+            Assert.Equal(new[] { "percentNewVisits=50", "visitors=224", "Visits=280" }, Sensor.Xml(run.Output).Elements("result").Select(r => r.Element("channel").Value + "=" + r.Element("value").Value));
         }
 
         [Fact]
