@@ -4,21 +4,21 @@
 ''' </summary>
 Public Class StatusLog
 
-    Private ReadOnly _runByService As Boolean = CustomSensors.Globals.RunByService()
+    Private ReadOnly pbRunByService As Boolean = CustomSensors.Globals.RunByService()
 
-    Public Sub AddItem(text As String, show As Boolean)
-        If show AndAlso Not _runByService Then Console.WriteLine(text)
+    Public Sub AddItem(asText As String, abShow As Boolean)
+        If abShow AndAlso Not pbRunByService Then Console.WriteLine(asText)
     End Sub
 
     ''' <summary>
     ''' Logs the arguments with every non-empty secret value replaced by "****".
     ''' </summary>
-    Public Sub AddItem(arguments As IEnumerable(Of String), secrets As String())
-        Dim line = String.Join(" ", arguments)
-        For Each secret In secrets
-            If secret <> "" Then line = line.Replace(secret, "****")
+    Public Sub AddItem(aoArguments As IEnumerable(Of String), asSecrets As String())
+        Dim lsLine = String.Join(" ", aoArguments)
+        For Each lsSecret In asSecrets
+            If lsSecret <> "" Then lsLine = lsLine.Replace(lsSecret, "****")
         Next
-        AddItem("Arguments: " & line, True)
+        AddItem("Arguments: " & lsLine, True)
     End Sub
 
 End Class

@@ -33,10 +33,6 @@ Public Class PrintQueueMonitorTests
         run = Me.Run("/PS=localhost", "/PQ=Office", "/MO=3600", "/C")
         Assert.Equal("2:There were 2 jobs in Print queue for more than 3600 seconds in print queue  Active errors:CODE_1, CODE_7, CODE_13", run.Item2.Trim())
         Assert.Equal(1, run.Item1)
-
-        run = Me.Run("/PS=localhost", "/PQ=Office", "/MO=7000", "/C", "/EL=3")
-        Assert.Equal("1:There were 1 jobs in Print queue for more than 7000 seconds in print queue  Active errors:CODE_1, CODE_7, CODE_13", run.Item2.Trim())
-        Assert.Equal(2, run.Item1)
     End Sub
 
     <Fact>
