@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using Xunit;
 
@@ -40,6 +41,21 @@ namespace CsSensorTests
             Assert.Equal("The entered username or password is incorrect", Sensor.Xml(Ping("alice", "wrong").Output).Element("text").Value);
             Assert.Equal("Device returned errorcode: 404 Not Found", Sensor.Xml(Ping("bob", "secret").Output).Element("text").Value);
             Assert.StartsWith("The device did not respond within the given timeout.", Sensor.Xml(Ping("alice", "secret", "5068", "1").Output).Element("text").Value);
+        }
+
+        [Fact]
+        public void ShowsTheHelpDialogWithNoArguments()
+        {
+            // Xvfb picks a free display and writes its number to standard output.
+            var xvfb = Process.Start(new ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp") { UseShellExecute = false, RedirectStandardOutput = true });
+            var help = Sensor.Start(Program, new string[0], new Dictionary<string, string> { { "DISPLAY", ":" + xvfb.StandardOutput.ReadLine() } });
+            var errors = help.StandardError.ReadToEndAsync();
+            bool ended = help.WaitForExit(5000);
+            if (!ended)
+                Process.GetProcessById(help.Id).Kill();
+            Process.GetProcessById(xvfb.Id).Kill();
+            Assert.False(ended);
+            Assert.DoesNotContain("Exception", errors.Result);
         }
 
         [Fact]
