@@ -1,14 +1,14 @@
-' Stand-in for the router (a device, not rebuilt): a small TR-064 server on a loopback address,
-' port 49000, that answers the GetAddonInfos call of the WANCommonInterfaceConfig service with
-' byte counters it keeps, and a SOAP fault for any other call.
-' Usage: FritzBox.exe [address] (default 127.0.0.1)
+' Stand-in for the router (a device, not rebuilt): a small TR-064 server on 127.0.0.1, port 49000,
+' that answers the GetAddonInfos call of the WANCommonInterfaceConfig service with byte counters it
+' keeps, and a SOAP fault for any other call.
+' Usage: FritzBox.exe
 Module Program
 
     Private _sent As Long = 0
     Private _received As Long = 0
 
-    Sub Main(args As String())
-        Dim listener As New TcpListener(IPAddress.Parse(If(args.Length > 0, args(0), "127.0.0.1")), 49000)
+    Sub Main()
+        Dim listener As New TcpListener(IPAddress.Loopback, 49000)
         listener.Start()
         Console.WriteLine("Listening on {0}", listener.LocalEndpoint)
         Do

@@ -35,7 +35,7 @@ Namespace System.Management
         End Sub
 
         Public Sub New(path As String, options As ConnectionOptions)
-            Machine = path.TrimStart("\"c).Split("\"c)(0)
+            Machine = path.Substring(2).Split("\"c)(0)
             _options = options
         End Sub
 
