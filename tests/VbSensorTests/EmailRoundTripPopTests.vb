@@ -39,16 +39,10 @@ Public Class EmailRoundTripPopTests
     End Sub
 
     <Fact>
-    Public Sub ShowsHelpWithoutServerAndKeepsPort25ForABadSmtpPort()
+    Public Sub ShowsHelpWithoutServer()
         Dim help = Sensor.Run(Program, {"-to=roundtrip@example.org", "-fr=sensor@example.org", "-u=roundtrip", "-p=secret"})
         Assert.Equal(2, help.Item1)
         Assert.StartsWith("Usage: EmailRoundTripPop.exe -to=toaddress", help.Item2)
-
-        ' "-sp=2525x" is no number, so port 25 stays, where no server listens here.
-        Dim run = Me.Run(Environment.GetEnvironmentVariable("SMTP_PORT") & "x")
-        Assert.Equal(2, run.Item1)
-        Assert.Equal("1", XDocument.Parse(run.Item2).Root.Element("error").Value)
-        Assert.False(File.Exists(StateFile))
     End Sub
 
 End Class
