@@ -1,23 +1,13 @@
 Public Class PrintQueueMonitorTests
-    Implements IDisposable
-
-    Private ReadOnly Program As String = Sensor.ProgramPath("007_PrintQueueMonitor/src", "PrintQueueMonitor.exe")
-    Private ReadOnly Hosts As String = Sensor.NewHosts()
+    Inherits HostsTests
 
     Public Sub New()
+        MyBase.New(Sensor.ProgramPath("007_PrintQueueMonitor/src", "PrintQueueMonitor.exe"))
         Dim printers = Directory.CreateDirectory(Path.Combine(Hosts, "localhost", "printers")).FullName
         Dim job = Function(name As String, minutes As Integer) String.Format("Job={0}|{1:yyyy-MM-ddTHH:mm:ssZ}", name, Date.UtcNow.AddMinutes(-minutes))
         File.WriteAllLines(Path.Combine(printers, "Office.queue"), {job("Invoice.pdf", 120), job("Letter.docx", 2), job("Report.xlsx", 90), "Faults=IsDoorOpened,IsPaperJammed,NoToner"})
         File.WriteAllLines(Path.Combine(printers, "Labels.queue"), {job("Label.zpl", 1)})
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Hosts, True)
-    End Sub
-
-    Private Function Run(ParamArray arguments As String()) As Tuple(Of Integer, String)
-        Return Sensor.RunOn(Hosts, Program, arguments)
-    End Function
 
     <Fact>
     Public Sub ListsThePrintQueues()

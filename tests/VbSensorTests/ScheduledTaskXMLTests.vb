@@ -1,10 +1,8 @@
 Public Class ScheduledTaskXMLTests
-    Implements IDisposable
-
-    Private ReadOnly Program As String = Sensor.ProgramPath("004_My/src", "ScheduledTaskXML.exe")
-    Private ReadOnly Hosts As String = Sensor.NewHosts()
+    Inherits HostsTests
 
     Public Sub New()
+        MyBase.New(Sensor.ProgramPath("004_My/src", "ScheduledTaskXML.exe"))
         Machine("localhost", "6.1.7601", "")
         Machine("server5", "5.2.3790", "RemoteRegistry=Running")
         Machine("server7", "6.1.7601", "RemoteRegistry=Stopped")
@@ -13,10 +11,6 @@ Public Class ScheduledTaskXMLTests
         Task("localhost", "Reports/Weekly", Date.Now.AddDays(-7), 0, "Enabled=False")
         File.WriteAllText(Path.Combine(Hosts, "localhost", "tasks", "Reports", "Yearly.job"), "Enabled=True")
         Task("server5", "Cleanup", Date.Now.AddMinutes(-30), 2)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Hosts, True)
     End Sub
 
     Private Sub Machine(name As String, version As String, services As String)
@@ -28,14 +22,6 @@ Public Class ScheduledTaskXMLTests
     Private Sub Task(machine As String, name As String, lastRun As Date, result As Integer, Optional extra As String = "")
         File.WriteAllText(Path.Combine(Hosts, machine, "tasks", name & ".job"), String.Format("LastRunTime={0:yyyy-MM-dd HH:mm:ss}{1}LastTaskResult={2}{1}{3}", lastRun, vbLf, result, extra))
     End Sub
-
-    Private Function Run(ParamArray arguments As String()) As Tuple(Of Integer, String)
-        Return Sensor.RunOn(Hosts, Program, arguments)
-    End Function
-
-    Private Function ErrorText(ParamArray arguments As String()) As String
-        Return Sensor.ErrorText(Run(arguments))
-    End Function
 
     <Fact>
     Public Sub ListsTheTasksOfEveryFolder()

@@ -47,20 +47,6 @@ Public Module Sensor
     End Function
 
     ''' <summary>
-    ''' A new empty folder for the Windows host stand-in's machines (WINDOWS_HOSTS).
-    ''' </summary>
-    Public Function NewHosts() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hosts-" & Guid.NewGuid().ToString("N"))).FullName
-    End Function
-
-    ''' <summary>
-    ''' Runs the program with WINDOWS_HOSTS set to the machines' folder.
-    ''' </summary>
-    Public Function RunOn(hosts As String, program As String, arguments As IEnumerable(Of String)) As Tuple(Of Integer, String)
-        Return Run(program, arguments, New Dictionary(Of String, String) From {{"WINDOWS_HOSTS", hosts}})
-    End Function
-
-    ''' <summary>
     ''' The text of the error document a run printed; the run must have ended with exit code 2.
     ''' </summary>
     Public Function ErrorText(run As Tuple(Of Integer, String)) As String
@@ -92,3 +78,31 @@ Public Module Sensor
     End Sub
 
 End Module
+
+''' <summary>
+''' Tests of a program that reaches its machines through the Windows host stand-in: a new empty
+''' folder for the machines, deleted at the end, and runs with WINDOWS_HOSTS set to it.
+''' </summary>
+Public MustInherit Class HostsTests
+    Implements IDisposable
+
+    Protected ReadOnly Program As String
+    Protected ReadOnly Hosts As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hosts-" & Guid.NewGuid().ToString("N"))).FullName
+
+    Protected Sub New(program As String)
+        Me.Program = program
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Hosts, True)
+    End Sub
+
+    Protected Function Run(ParamArray arguments As String()) As Tuple(Of Integer, String)
+        Return Sensor.Run(Program, arguments, New Dictionary(Of String, String) From {{"WINDOWS_HOSTS", Hosts}})
+    End Function
+
+    Protected Function ErrorText(ParamArray arguments As String()) As String
+        Return Sensor.ErrorText(Run(arguments))
+    End Function
+
+End Class

@@ -1,12 +1,11 @@
 Public Class WSUSXMLTests
-    Implements IDisposable
+    Inherits HostsTests
 
-    Private ReadOnly Program As String = Sensor.ProgramPath("012_My/src", "WSUSXML.exe")
-    Private ReadOnly Hosts As String = Sensor.NewHosts()
     ' Where WSUSXML loads the WSUS API from, as the admin console installs it.
     Private ReadOnly ApiFolder As String = Path.Combine(FileIO.SpecialDirectories.ProgramFiles, "Update Services", "Api")
 
     Public Sub New()
+        MyBase.New(Sensor.ProgramPath("012_My/src", "WSUSXML.exe"))
         Directory.CreateDirectory(ApiFolder)
         File.Copy(Sensor.ProgramPath("stubs/Microsoft.UpdateServices.Administration", "Microsoft.UpdateServices.Administration.dll"), Path.Combine(ApiFolder, "Microsoft.UpdateServices.Administration.dll"), True)
         Dim wsus = Directory.CreateDirectory(Path.Combine(Hosts, "localhost", "wsus")).FullName
@@ -16,18 +15,6 @@ Public Class WSUSXMLTests
         File.WriteAllLines(Path.Combine(wsus, "computers.txt"), {synced("pc1", 1), synced("pc2", 10), synced("pc3", 40)})
         File.WriteAllLines(Path.Combine(wsus, "updates.txt"), {"KB1=NotApproved|2", "KB2=NotApproved|0", "KB3=Approved|4", "KB4=NotApproved|1"})
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Hosts, True)
-    End Sub
-
-    Private Function Run(ParamArray arguments As String()) As Tuple(Of Integer, String)
-        Return Sensor.RunOn(Hosts, Program, arguments)
-    End Function
-
-    Private Function ErrorText(ParamArray arguments As String()) As String
-        Return Sensor.ErrorText(Run(arguments))
-    End Function
 
     <Fact>
     Public Sub WritesEveryStatisticAsAChannel()
