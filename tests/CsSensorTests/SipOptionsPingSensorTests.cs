@@ -46,15 +46,16 @@ namespace CsSensorTests
         [Fact]
         public void ShowsTheHelpDialogWithNoArguments()
         {
-            // Xvfb picks a free display and writes its number to standard output.
-            var xvfb = Process.Start(new ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp") { UseShellExecute = false, RedirectStandardOutput = true });
-            var help = Sensor.Start(Program, new string[0], new Dictionary<string, string> { { "DISPLAY", ":" + xvfb.StandardOutput.ReadLine() } });
+            // Xvfb picks a free display and writes its number to standard output; it listens on
+            // loopback TCP alone, so that a /tmp/.X11-unix it may not write to doesn't matter.
+            var xvfb = Process.Start(new ProcessStartInfo("Xvfb", "-displayfd 1 -listen tcp -nolisten unix -nolisten local") { UseShellExecute = false, RedirectStandardOutput = true });
+            var help = Sensor.Start(Program, new string[0], new Dictionary<string, string> { { "DISPLAY", "127.0.0.1:" + xvfb.StandardOutput.ReadLine() } });
             var errors = help.StandardError.ReadToEndAsync();
             bool ended = help.WaitForExit(5000);
             if (!ended)
                 Process.GetProcessById(help.Id).Kill();
             Process.GetProcessById(xvfb.Id).Kill();
-            Assert.False(ended);
+            Assert.False(ended, errors.Result);
             Assert.DoesNotContain("Exception", errors.Result);
         }
 
