@@ -65,12 +65,16 @@ Module MainMod
                 'Wait a little while for the response
                 System.Threading.Thread.Sleep(500)
 
-                ' VB array bounds are inclusive, so this buffer holds 2049 bytes.
+                ' VB array bounds are inclusive, so this buffer holds 2049 bytes. The request asks
+                ' the router to close the connection after its reply, so reading until the stream
+                ' ends gets the whole reply, however many packets it comes in.
                 Dim bytes(2048) As [Byte]
-                ' A single Read returns only what has arrived so far. A reply split across packets
-                ' is cut short, and LoadXml then throws.
+                Dim response = ""
                 Dim bytesRead As Int32 = ns.Read(bytes, 0, bytes.Length)
-                Dim response = System.Text.Encoding.ASCII.GetString(bytes, 0, bytesRead)
+                Do While bytesRead > 0
+                    response &= System.Text.Encoding.ASCII.GetString(bytes, 0, bytesRead)
+                    bytesRead = ns.Read(bytes, 0, bytes.Length)
+                Loop
                 ' Everything before the XML declaration, such as the HTTP headers, is dropped. If
                 ' the declaration is missing, IndexOf gives -1 and Substring throws, which Main
                 ' reports.

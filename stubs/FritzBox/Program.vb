@@ -1,6 +1,7 @@
 ' Stand-in for the router (a device, not rebuilt): a small TR-064 server on 127.0.0.1, port 49000,
 ' that answers the GetAddonInfos call of the WANCommonInterfaceConfig service with byte counters it
-' keeps, and a SOAP fault for any other call.
+' keeps, and a SOAP fault for any other call; the body of each reply comes a second after its
+' headers.
 ' Usage: FritzBox.exe
 Module Program
 
@@ -39,7 +40,12 @@ Module Program
         Console.WriteLine("{0} -> {1}", action, status)
         Dim xml = "<?xml version=""1.0""?>" & vbCrLf & "<s:Envelope xmlns:s=""http://schemas.xmlsoap.org/soap/envelope/"" s:encodingStyle=""http://schemas.xmlsoap.org/soap/encoding/""><s:Body>" & body & "</s:Body></s:Envelope>"
         Dim reply = Encoding.ASCII.GetBytes(String.Format("HTTP/1.1 {0}{1}Content-Type: text/xml; charset=""utf-8""{1}Content-Length: {2}{1}Connection: close{1}{1}{3}", status, vbCrLf, xml.Length, xml))
-        stream.Write(reply, 0, reply.Length)
+        ' As a busy router does, the reply comes in two packets: the headers at once, the body a
+        ' second later.
+        Dim headers = reply.Length - xml.Length
+        stream.Write(reply, 0, headers)
+        Threading.Thread.Sleep(1000)
+        stream.Write(reply, headers, xml.Length)
     End Sub
 
     ''' <summary>
