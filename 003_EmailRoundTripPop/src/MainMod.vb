@@ -170,7 +170,11 @@ Module MainMod
         ' The sensor headers and Received headers are all this method reads.
         Dim msgSet As EmailBundle = _mailMan.GetHeaders(0, 0, _mailMan.CheckMail - 1)
 
-        _timer.Stop()
+        ' Under the timer's lock, so a timeout that fires now is either reported before this or
+        ' not at all.
+        SyncLock _timer
+            _timer.Stop()
+        End SyncLock
         ' If the timer fired during GetHeaders, the timeout has already been reported. The results
         ' are then ignored, and the stored id stays in place for the next run.
         If Not _handled Then
@@ -317,11 +321,15 @@ Module MainMod
         Globals.ShowHelp("-to=toaddress -fr=fromaddress -u=username -p=password|passhash -s=mailserver [-pp=POPport] [-sp=SMTPport] [-ssl] [-t=xx]", Options, "The number of seconds it took for the roundtrip to complete.")
     End Sub
     Private Sub timerElapsed(sender As Object, e As ElapsedEventArgs)
-        _timer.Enabled = False
-        _handled = True
-        _mailMan.CloseSmtpConnection()
-        _mailMan.Dispose()
-        _mailMan = Nothing
-        Globals.HandleError($"Timeout connection to mailserver {_mailServer} on port {_mailPOPPort}", False)
+        SyncLock _timer
+            ' Stopped once GetHeaders returned: the run goes on with its results.
+            If Not _timer.Enabled Then Return
+            _timer.Enabled = False
+            _handled = True
+            ' Ends the POP3 session that GetHeaders is using, which stops the fetch. The mail object
+            ' stays, since GetHeaders still holds it, and HandleError ends the process.
+            _mailMan.Pop3EndSession()
+            Globals.HandleError($"Timeout connection to mailserver {_mailServer} on port {_mailPOPPort}", False)
+        End SyncLock
     End Sub
 End Module

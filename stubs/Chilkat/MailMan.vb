@@ -47,7 +47,10 @@ Public Class MailMan
         Return False
     End Function
 
-    Public Function CloseSmtpConnection() As Boolean
+    ''' <summary>
+    ''' Ends the POP3 session; a locked component has none.
+    ''' </summary>
+    Public Function Pop3EndSession() As Boolean
         Return True
     End Function
 
