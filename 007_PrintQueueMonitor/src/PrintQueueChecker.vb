@@ -204,16 +204,17 @@ Module PrintQueueChecker
                     ' TimeJobSubmitted is converted to local time so it can be compared with
                     ' DateTime.Now.
                     Dim llTimeSubmitted As DateTime = System.TimeZone.CurrentTimeZone.ToLocalTime(oJob.TimeJobSubmitted)
-                    If llTimeSubmitted.AddSeconds(piMinutesOffline) < DateTime.Now Then
+                    If llTimeSubmitted.AddMinutes(piMinutesOffline) < DateTime.Now Then
                         liJobsOffline = liJobsOffline + 1
                     End If
                 Next
+
+                lbValidPrintQueueName = PrintQueueErrors(oPrintQueue)
 
                 ' only scan 1 print queue
                 If pbScanAllPrintQueues = False Then
                     Exit For
                 End If
-                lbValidPrintQueueName = PrintQueueErrors(oPrintQueue)
                 Exit For
             End If
         Next
@@ -225,11 +226,11 @@ Module PrintQueueChecker
         End If
 
 
-        Dim lsErrorText As String = String.Format("There were {0} jobs in Print queue for more than {1} seconds", liJobsOffline, lbValidPrintQueueName)
+        Dim lsErrorText As String = String.Format("There were {0} jobs in Print queue for more than {1} minutes{2}", liJobsOffline, piMinutesOffline, lbValidPrintQueueName)
 
         ' A threshold of 0 keeps the shorter message.
         If piMinutesOffline > 0 Then
-            lsErrorText = String.Format("There were {0} jobs in Print queue for more than {1} seconds in print queue {2}", liJobsOffline, piMinutesOffline, lbValidPrintQueueName)
+            lsErrorText = String.Format("There were {0} jobs in Print queue for more than {1} minutes in print queue {2}", liJobsOffline, piMinutesOffline, lbValidPrintQueueName)
         End If
 
         Dim loResultCode As Reporter.ReportSeverity = Reporter.ReportSeverity.Ok

@@ -16,12 +16,10 @@ Public Class PrintQueueMonitorTests
 
     <Fact>
     Public Sub CountsTheWaitingJobsAndNamesTheFaults()
-        Dim run = Me.Run("/PS=127.0.0.1", "/PQ=office", "/MO=3600")
-        Assert.Equal("2:There were 2 jobs in Print queue for more than 3600 seconds in print queue", run.Item2.Trim())
-        Assert.Equal(0, run.Item1)
-
-        run = Me.Run("/PS=localhost", "/PQ=Office", "/MO=3600", "/C")
-        Assert.Equal("2:There were 2 jobs in Print queue for more than 3600 seconds in print queue  Active errors:CODE_1, CODE_7, CODE_13", run.Item2.Trim())
+        ' /MO is in minutes: the jobs of 120 and 90 minutes count, the one of 2 minutes doesn't.
+        ' The faults are checked without /C too.
+        Dim run = Me.Run("/PS=127.0.0.1", "/PQ=office", "/MO=60")
+        Assert.Equal("2:There were 2 jobs in Print queue for more than 60 minutes in print queue  Active errors:CODE_1, CODE_7, CODE_13", run.Item2.Trim())
         Assert.Equal(1, run.Item1)
     End Sub
 
