@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Xml;
 
 namespace ResultWriter
@@ -83,9 +84,9 @@ namespace ResultWriter
                     break;
 
                 case ResultType.Float:
-                    // The "F" format uses the current culture and two decimals, so 3.14159 becomes
-                    // 3.14 and the decimal separator may be a comma.
-                    value.InnerText = ValueF.ToString("F");
+                    // The invariant culture keeps '.' as the decimal separator and every decimal,
+                    // so 3.14159 stays 3.14159 whatever the machine's culture.
+                    value.InnerText = ValueF.ToString(CultureInfo.InvariantCulture);
                     break;
             }
         }

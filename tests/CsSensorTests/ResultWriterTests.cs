@@ -1,4 +1,7 @@
+using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
+using System.Threading;
 using System.Xml.Linq;
 using ResultWriter;
 using Xunit;
@@ -17,16 +20,21 @@ namespace CsSensorTests
         {
             var set = new XmlResultSet { HasChanged = true };
             set.Add(new Result(3) { Type = ResultType.Integer, ValueI = 42, HasChanged = false });
-            set.Add(new Result("Load") { Type = ResultType.Float, ValueF = 0.75 });
+            set.Add(new Result("Load") { Type = ResultType.Float, ValueF = 0.755 });
             set.Add(new Result("Packets") { Type = ResultType.Counter, ValueI = 1200 });
 
-            var results = Print(set).Elements("result").ToList();
+            // On a machine whose culture writes a comma, the value keeps its point and decimals.
+            var culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            List<XElement> results;
+            try { results = Print(set).Elements("result").ToList(); }
+            finally { Thread.CurrentThread.CurrentCulture = culture; }
             Assert.Equal("3", results[0].Element("ChannelId").Value);
             Assert.Equal("42", results[0].Element("Value").Value);
             Assert.Equal("0", results[0].Element("float").Value);
             Assert.Equal("true", results[0].Element("notifyChanged").Value);
             Assert.Equal("Load", results[1].Element("Channel").Value);
-            Assert.Equal("0.75", results[1].Element("Value").Value);
+            Assert.Equal("0.755", results[1].Element("Value").Value);
             Assert.Equal("1", results[1].Element("float").Value);
             Assert.Equal("Absolute", results[1].Element("mode").Value);
             Assert.Null(results[1].Element("notifyChanged"));
