@@ -32,18 +32,18 @@ namespace SipOptionsPingSensor
 
             foreach (string arg in args)
             {
-                string current_argument = arg.Substring(0, arg.LastIndexOf("=") + 1);
+                string current_argument = arg.Substring(0, arg.IndexOf("=") + 1);
                 switch (current_argument)
                 {
                     case "-ip=":
-                        sip_server_ip = arg.Substring(arg.LastIndexOf("=") + 1);
+                        sip_server_ip = arg.Substring(arg.IndexOf("=") + 1);
                         break;
                     case "-port=":
                         try
                         {
                             // Only FormatException is caught; a number too large for int throws
                             // OverflowException and ends the program.
-                            port = int.Parse(arg.Substring(arg.LastIndexOf("=") + 1));
+                            port = int.Parse(arg.Substring(arg.IndexOf("=") + 1));
                         }
                         catch (FormatException)
                         {
@@ -54,15 +54,15 @@ namespace SipOptionsPingSensor
 
                         break;
                     case "-user=":
-                        sip_username = arg.Substring(arg.LastIndexOf("=") + 1);
+                        sip_username = arg.Substring(arg.IndexOf("=") + 1);
                         break;
                     case "-pw=":
-                        sip_pw = arg.Substring(arg.LastIndexOf("=") + 1);
+                        sip_pw = arg.Substring(arg.IndexOf("=") + 1);
                         break;
                     case "-timeout=":
                         try
                         {
-                            timeout = int.Parse(arg.Substring(arg.LastIndexOf("=") + 1));
+                            timeout = int.Parse(arg.Substring(arg.IndexOf("=") + 1));
                         }
                         catch (FormatException)
                         {
@@ -75,7 +75,7 @@ namespace SipOptionsPingSensor
                     case "-retry=":
                         try
                         {
-                            retrys = int.Parse(arg.Substring(arg.LastIndexOf("=") + 1));
+                            retrys = int.Parse(arg.Substring(arg.IndexOf("=") + 1));
                         }
                         catch (FormatException)
                         {

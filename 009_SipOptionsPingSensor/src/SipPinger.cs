@@ -134,7 +134,7 @@ namespace SipOptionsPingSensor
                         string.Format("<value>{0}</value>\r\n", this.Duration.TotalMilliseconds.ToString(CultureInfo.GetCultureInfo("en-US").NumberFormat)) +
                         "</result>\r\n" +
                         "</prtg>");
-                } else if (firstError == 401 || firstError == 407) {
+                } else if ((firstError == 401 || firstError == 407) && result != 999) {
                     Console.WriteLine("<prtg>\r\n" +
                         "<error>1</error>\r\n" +
                         "<text>The entered username or password is incorrect</text>\r\n" +

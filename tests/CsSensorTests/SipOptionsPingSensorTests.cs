@@ -8,7 +8,7 @@ namespace CsSensorTests
     public class SipOptionsPingSensorTests : IDisposable
     {
         private readonly string Program = Sensor.ProgramPath("009_SipOptionsPingSensor/src", "SipOptionsPingSensor.exe");
-        private readonly Process gateway = Sensor.Start(Sensor.ProgramPath("stubs/SipGateway", "SipGateway.exe"), new[] { "5067", "alice", "secret" });
+        private readonly Process gateway = Sensor.Start(Sensor.ProgramPath("stubs/SipGateway", "SipGateway.exe"), new[] { "5067", "alice", "pass=word" });
 
         public SipOptionsPingSensorTests()
         {
@@ -28,7 +28,8 @@ namespace CsSensorTests
         [Fact]
         public void AnswersTheChallengeAndReportsTheResponseTime()
         {
-            var run = Ping("alice", "secret");
+            // The password holds "=": the value is all that follows the first one.
+            var run = Ping("alice", "pass=word");
             var prtg = Sensor.Xml(run.Output);
             Assert.Equal(0, run.ExitCode);
             Assert.Equal("Response Time", prtg.Element("result").Element("channel").Value);
