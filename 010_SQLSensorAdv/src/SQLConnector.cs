@@ -96,7 +96,7 @@ namespace SQLSensorAdv
             {
                 if (this._debuglog != null)
                 {
-                    this._debuglog.WriteLine("{0:dd.MM.yy hh:mm:ss}: {1}", DateTime.Now, text);
+                    this._debuglog.WriteLine("{0:dd.MM.yy HH:mm:ss}: {1}", DateTime.Now, text);
                 }
             }
             catch (System.Exception) { }
@@ -269,6 +269,8 @@ namespace SQLSensorAdv
                                             break;
                                         }
                                     }
+                                    // The first table with the key wins, as in ColumnName mode.
+                                    if (rowFound) break;
                                 }
                                 if (!rowFound) throw new Exception(string.Format("Key \"{0}\" could not be found in the returned datatable", selector));
                                 break;
@@ -293,8 +295,8 @@ namespace SQLSensorAdv
                 }
             }
             // msgtemplate is a composite format string with {0} for the message; unbalanced braces
-            // make string.Format throw.
-            result += string.Format("\t<text>{0}</text>\r\n", string.Format(msgtemplate, this.Msg));
+            // make string.Format throw. The text is escaped, as a cell may hold '&' or '<'.
+            result += string.Format("\t<text>{0}</text>\r\n", System.Security.SecurityElement.Escape(string.Format(msgtemplate, this.Msg)));
             Console.Write(result + "</prtg>");
         }
 
@@ -347,7 +349,7 @@ namespace SQLSensorAdv
                     return parseValue(((TimeSpan)value).TotalSeconds, ch);
                 case "System.Boolean":
                     this.DebugLog(string.Format("{0}: [Boolean] -> [Integer]", ch.Name));
-                    return parseValue(((bool)value) == true ? 0 : 1, ch);
+                    return parseValue(((bool)value) == true ? 1 : 0, ch);
                 case "System.Decimal":
                     this.DebugLog(string.Format("{0}: {1} [Decimal]", ch.Name, value));
                     return parseNumber((decimal)value, ch);
@@ -527,6 +529,8 @@ namespace SQLSensorAdv
                     if (kerberos)
                     {
                         ocsb.PersistSecurityInfo = true;
+                        // "/" asks for external (OS) authentication as the impersonated account.
+                        ocsb.UserID = "/";
                     }
                     else
                     {
@@ -544,7 +548,7 @@ namespace SQLSensorAdv
                     MySqlConnectionStringBuilder mcsb = dcsb as MySqlConnectionStringBuilder;
                     mcsb.Server = host;
                     mcsb.Database = pars["database"];
-                    try { checkParam(pars, "timeout"); mcsb.ConnectionTimeout = uint.Parse(pars["timeout"]) - 5; } catch {/* just use the default value*/}
+                    try { checkParam(pars, "timeout"); mcsb.ConnectionTimeout = checked(uint.Parse(pars["timeout"]) - 5); } catch {/* just use the default value*/}
 
                     // Port 0 keeps the driver's default.
                     if (port > 0) mcsb.Port = port;
@@ -589,11 +593,17 @@ namespace SQLSensorAdv
                     icon = new OleDbConnection();
                     dcsb = new OleDbConnectionStringBuilder();
                     OleDbConnectionStringBuilder oleDbScsb = dcsb as OleDbConnectionStringBuilder;
-                    // Only host reaches the OLE DB connection string, as its data source.
+                    // Host is the OLE DB data source; the logon is integrated or dbuser and dbpass.
                     oleDbScsb.DataSource = host;
                     if (kerberos)
                     {
                         oleDbScsb.PersistSecurityInfo = true;
+                        oleDbScsb["Integrated Security"] = "SSPI";
+                    }
+                    else
+                    {
+                        oleDbScsb["User ID"] = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        oleDbScsb["Password"] = dPass;
                     }
                     ida = new OleDbDataAdapter();
                     break;
@@ -641,7 +651,7 @@ namespace SQLSensorAdv
                 // Splits on semicolons outside single quotes, e.g. "UPDATE t SET a='x;y'; SELECT
                 // 1" gives two statements. Empty segments, such as after a trailing ';', produce
                 // no match.
-                foreach (Match m in new Regex("(?<=^|;)([^';]+('[^']*')*[^';]*)+(?=;|$)").Matches(querys))
+                foreach (Match m in new Regex("(?<=^|;)[^';](?:[^';]|'[^']*')*(?=;|$)").Matches(querys))
                 {
                     string query = m.Value;
                     this.DebugLog(string.Format("Running Command '{0}'", query));

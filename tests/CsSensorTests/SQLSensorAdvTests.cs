@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Threading.Tasks;
 using System.Xml.Linq;
 using SQLSensorAdv;
 using Xunit;
@@ -67,6 +68,7 @@ namespace CsSensorTests
             Assert.Equal(new[] { "10" }, Values(run.Prtg));
             Assert.Equal("3", run.Prtg.Elements("result").ElementAt(2).Element("value").Value);
             Assert.Equal("first: alpha", run.Prtg.Element("text").Value);
+            Assert.Equal("R&D <lab>", Run("-server=" + server, "-query=SELECT 'R&D <lab>' AS name, 1 AS one", "-selectors=one", "-msgselector=name").Prtg.Element("text").Value);
 
             Assert.Equal(new[] { "10" }, Values(Run("-server=" + server, "-query=SELECT name, amount FROM readings ORDER BY name", "-selectors=amount").Prtg));
             Assert.Equal(new[] { "10", "30" }, Values(Run("-server=" + server, "-selectvalue=RowNumber", "-query=SELECT amount FROM readings ORDER BY name", "-channelnames=A|B", "-selectors=0|2", "-units=Count|Count", "-customunits=|", "-isdif=0|1").Prtg));
@@ -96,16 +98,25 @@ namespace CsSensorTests
         }
 
         [Theory, InlineData("PostgreSQL")]
-        public void ConvertsNullsStringsTimesAndDates(string server)
+        public void ConvertsNullsStringsTimesDatesAndBooleans(string server)
         {
             Assert.Equal(new[] { "0" }, Values(Run("-server=" + server, "-query=SELECT NULL AS n", "-selectors=n").Prtg));
             Assert.Equal("A is [DBNull].", Error(Run("-server=" + server, "-query=SELECT NULL AS n", "-selectors=n", "-handledbnull=1").Prtg));
 
-            var run = Run("-server=" + server, "-query=SELECT '12' AS i, '12.5' AS d, '01:30:00' AS t, '01/02/1900' AS s", "-channelnames=I|D|T|S", "-selectors=i|d|t|s", "-units=Count|Count|Count|Count", "-customunits=|||", "-isdif=0|0|0|0");
-            Assert.Equal(new[] { "12", "12.5", "5400", "86400" }, Values(run.Prtg));
+            var run = Run("-server=" + server, "-query=SELECT '12' AS i, '12.5' AS d, '01:30:00' AS t, '01/02/1900' AS s, true AS y, false AS n", "-channelnames=I|D|T|S|Y|N", "-selectors=i|d|t|s|y|n", "-units=Count|Count|Count|Count|Count|Count", "-customunits=|||||", "-isdif=0|0|0|0|0|0");
+            Assert.Equal(new[] { "12", "12.5", "5400", "86400", "1", "0" }, Values(run.Prtg));
             Assert.Equal("1", run.Prtg.Elements("result").ElementAt(4).Element("Float").Value);
             Assert.Null(run.Prtg.Elements("result").ElementAt(3).Element("Float"));
             Assert.StartsWith("I: \"later\" [System.String] value can not be parsed.", Error(Run("-server=" + server, "-query=SELECT 'later' AS i", "-channelnames=I", "-selectors=i").Prtg));
+        }
+
+        [Fact]
+        public void SkipsAStatementWithAnOddApostropheAtOnce()
+        {
+            var run = Task.Run(() => Run("-server=PostgreSQL", "-query=SELECT 1 AS one; SELECT 2 AS two -- the second query's comment", "-selectors=one"));
+            Assert.True(run.Wait(TimeSpan.FromSeconds(30)), "the query was not split");
+            Assert.Equal(new[] { "1" }, Values(run.Result.Prtg));
+            Assert.Equal("1", run.Result.Prtg.Elements("result").ElementAt(2).Element("value").Value);
         }
 
         [Fact]
