@@ -81,12 +81,13 @@ Module Program
                 Select Case s.Substring(0, 4)
 
                     Case "-srv", "-srv="
-                        sWSUSserver = s.Substring(4)
+                        ' The "=" of the documented "-srv=name" form is not part of the value.
+                        sWSUSserver = s.Substring(4).TrimStart("="c)
                     Case "-prt", "-prt="
                         ' Integer.TryParse writes 0 when the text does not parse, so a malformed
                         ' -prt sets the port to 0 rather than keeping 8530. The -ssl switch never
                         ' changes the port.
-                        Integer.TryParse(s.Substring(4), iWSUSPort)
+                        Integer.TryParse(s.Substring(4).TrimStart("="c), iWSUSPort)
                 End Select
             End If
 
@@ -95,16 +96,17 @@ Module Program
                 Select Case s.ToLower.Substring(0, 3)
 
                     Case "-ss", "-ss="
-                        sSQLServer = s.Substring(3)
+                        ' "-ssl" starts with "-ss" too, and is no SQL server.
+                        If s.ToLower() <> "-ssl" Then sSQLServer = s.Substring(3).TrimStart("="c)
                     Case "-db", "-db="
-                        sSQLDB = s.Substring(3)
+                        sSQLDB = s.Substring(3).TrimStart("="c)
                     Case "-ad", "-ad="
                         ' A value that does not parse becomes 0 here too. With -ad at 0 every
                         ' computer whose last sync is not in the future counts as unreporting.
                         ' With -ly at 0 only statistic 0 is collected.
-                        Integer.TryParse(s.Substring(3), iDaysToConsiderComputerStale)
+                        Integer.TryParse(s.Substring(3).TrimStart("="c), iDaysToConsiderComputerStale)
                     Case "-ly", "-ly="
-                        Integer.TryParse(s.Substring(3), iStaleUpdateApprovalType)
+                        Integer.TryParse(s.Substring(3).TrimStart("="c), iStaleUpdateApprovalType)
                 End Select
 
             End If
@@ -369,10 +371,11 @@ Module Program
     ''' Nothing, so the runtime reports its usual load failure.
     ''' </summary>
     Private Function CurrentDomain_AssemblyResolve(ByVal sender As Object, ByVal args As ResolveEventArgs) As Assembly
-        PTFlog.WriteToLogFile("Attempting to resolve assembly: " & IO.Path.GetFileNameWithoutExtension(args.Name), True)
+        PTFlog.WriteToLogFile("Attempting to resolve assembly: " & New AssemblyName(args.Name).Name, True)
         Dim assemblies As AssemblyName() = System.Reflection.Assembly.GetExecutingAssembly().GetReferencedAssemblies()
         For Each asm As AssemblyName In assemblies
-            If (IO.Path.GetFileNameWithoutExtension(args.Name) = asm.Name) Then
+            ' The simple name of the assembly asked for, without its version, culture and key.
+            If (New AssemblyName(args.Name).Name = asm.Name) Then
                 PTFlog.WriteToLogFile("Found matching assembly name", True)
 
                 Dim apiFolder As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.ProgramFiles, "Update Services\API")
