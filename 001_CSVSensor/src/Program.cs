@@ -240,12 +240,12 @@ namespace CSVSensor
         private static void PrintError(string errorText)
         {
             // Errors use the same XML envelope as results, with <error>1</error> marking the
-            // failure.
+            // failure; the text is escaped, as a message may hold '&' or '<'.
             Console.OutputEncoding = Encoding.UTF8;
             Console.WriteLine("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
             Console.WriteLine("<prtg>");
             Console.WriteLine("\t<error>1</error>");
-            Console.WriteLine("\t<text>{0}</text>", errorText);
+            Console.WriteLine("\t<text>{0}</text>", SecurityElement.Escape(errorText));
             Console.Write("</prtg>");
             // Ends the process at once, so no caller continues after PrintError.
             Environment.Exit(5);
