@@ -225,25 +225,29 @@ Module MessageCounter
 
         If Not (flag) Then
             Журнал.bu(p.ev(-1264683185), True)
-            Dim queue As New MessageQueue(ПолучитьОчередь, QueueAccessMode.Peek)
-            ' SetAll makes every message property readable, including ArrivedTime, which the age
-            ' test needs.
-            queue.MessageReadPropertyFilter.SetAll()
+            ' Using closes the queue after the count, and when the count fails.
+            Using queue As New MessageQueue(ПолучитьОчередь, QueueAccessMode.Peek)
+                ' SetAll makes every message property readable, including ArrivedTime, which the
+                ' age test needs.
+                queue.MessageReadPropertyFilter.SetAll()
 
-            Отчет = ПодсчитатьСообщения(queue)
+                Отчет = ПодсчитатьСообщения(queue)
+            End Using
             Журнал.bu(String.Format(p.ev(-1264683168), _счетчик, (DateTime.Now - dateTime1).TotalSeconds), True)
         End If
         c.bw(Отчет, p.ev(-1264681510), c.bo.ok, False, Журнал)
     End Sub
 
     Private Sub ОтправитьТестовыеСообщения()
-        Dim Очередь As New MessageQueue(ПолучитьОчередь, QueueAccessMode.SendAndReceive)
-        Журнал.bu(p.ev(-1264683215), True)
-        Очередь.DefaultPropertiesToSend.Recoverable = True
-        For index As Integer = 1 To 10
-            Очередь.Send(p.ev(-1264683060), p.ev(-1264683011))
-        Next
-        Очередь.Close()
+        ' Using closes the queue when a send fails too.
+        Using Очередь As New MessageQueue(ПолучитьОчередь, QueueAccessMode.SendAndReceive)
+            Журнал.bu(p.ev(-1264683215), True)
+            Очередь.DefaultPropertiesToSend.Recoverable = True
+            For index As Integer = 1 To 10
+                Очередь.Send(p.ev(-1264683060), p.ev(-1264683011))
+            Next
+            Очередь.Close()
+        End Using
     End Sub
 
     Private Function ЗапроситьКоличествоWMI() As String
