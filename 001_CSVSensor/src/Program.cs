@@ -128,12 +128,12 @@ namespace CSVSensor
             {
                 // Text left of the FriendlyVolumeName column is the Name column, written as
                 // <server>.
-                var vfrd = list[i].Substring(0, start).Trim();
-                var vmpn = list[i].Substring(start).Trim();
+                var server = list[i].Substring(0, start).Trim();
+                var volume = list[i].Substring(start).Trim();
 
                 Console.WriteLine("  <item>");
-                Console.WriteLine("    <server>" + vfrd + "</server>");
-                Console.WriteLine("    <volume>" + vmpn + "</volume>");
+                Console.WriteLine("    <server>" + server + "</server>");
+                Console.WriteLine("    <volume>" + volume + "</volume>");
                 Console.WriteLine("  </item>");
             }
 
