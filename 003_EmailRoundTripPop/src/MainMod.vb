@@ -55,17 +55,17 @@ Module MainMod
                     Case "-pp:", "-pp="
                         Dim newPort As Integer
                         If Integer.TryParse(arg.Substring(4), newPort) Then
-                            _mailPOPPort = CInt(arg.Substring(4))
+                            _mailPOPPort = newPort
                         End If
                     Case "-sp:", "-sp="
                         Dim newPort As Integer
                         If Integer.TryParse(arg.Substring(4), newPort) Then
-                            _mailSMPTPort = CInt(arg.Substring(4))
+                            _mailSMPTPort = newPort
                         End If
                     Case "-id:", "-id="
-                        Dim newPort As Integer
-                        If Integer.TryParse(arg.Substring(4), newPort) Then
-                            _sensorID = CInt(arg.Substring(4))
+                        Dim newID As Integer
+                        If Integer.TryParse(arg.Substring(4), newID) Then
+                            _sensorID = newID
                         End If
                 End Select
             End If
@@ -96,7 +96,7 @@ Module MainMod
         If _timeOutSec > 0 Then
             ' Seconds to milliseconds, e.g. -t=30 gives 30000. This is used as both the connect
             ' timeout and the timer interval.
-            _timeOut = CInt(_timeOutSec * 1000)
+            _timeOut = _timeOutSec * 1000
         End If
         _password = Globals.FormatString(_password)
     End Sub
@@ -117,8 +117,7 @@ Module MainMod
         End If
     End Sub
     Private Sub SendMail()
-        Dim generator As Guid = System.Guid.NewGuid()
-        Dim roundTripID As String = generator.ToString()
+        Dim roundTripID As String = System.Guid.NewGuid().ToString()
         Dim objMailMessage As New MailMessage
         With objMailMessage
             .To.Add(_to)
@@ -192,8 +191,8 @@ Module MainMod
                     If Not _runByService Then
                         Console.Write(".")
                     End If
-                    If CType(msgSet.GetEmail(i), Chilkat.Email).GetHeaderField(idRoundTripHeader) = id Then
-                        emailFound = CType(msgSet.GetEmail(i), Chilkat.Email)
+                    If msgSet.GetEmail(i).GetHeaderField(idRoundTripHeader) = id Then
+                        emailFound = msgSet.GetEmail(i)
                         If Not _runByService Then
                             Console.WriteLine()
                         End If
@@ -212,15 +211,15 @@ Module MainMod
                 ' Deletes every email carrying this sensor's id, including late arrivals from
                 ' earlier runs. Sensors with other ids that share the mailbox keep their emails.
                 For i As Integer = 0 To msgSet.MessageCount - 1
-                    If CType(msgSet.GetEmail(i), Chilkat.Email).GetHeaderField(idSensorHeader) = _sensorID.ToString() Then
+                    If msgSet.GetEmail(i).GetHeaderField(idSensorHeader) = _sensorID.ToString() Then
                         If Not _runByService Then
-                            If CType(msgSet.GetEmail(i), Chilkat.Email).GetHeaderField(idRoundTripHeader) = id Then
+                            If msgSet.GetEmail(i).GetHeaderField(idRoundTripHeader) = id Then
                                 Console.WriteLine("Deleting roundtrip email")
                             Else
                                 Console.WriteLine("Deleting old roundtrip email")
                             End If
                         End If
-                        _mailMan.DeleteEmail(CType(msgSet.GetEmail(i), Chilkat.Email))
+                        _mailMan.DeleteEmail(msgSet.GetEmail(i))
                     End If
                 Next
             End If
@@ -232,13 +231,13 @@ Module MainMod
                     If emailFound.GetHeaderFieldName(i) = "Received" Then
                         ' The date follows the semicolon in a Received value. A value with no
                         ' semicolon throws here, and Main reports the error.
-                        strFirst = emailFound.GetHeaderFieldValue(i).Split(CChar(";"))(1)
+                        strFirst = emailFound.GetHeaderFieldValue(i).Split(";"c)(1)
                         Exit For
                     End If
                 Next
                 For i As Integer = emailFound.NumHeaderFields - 1 To 0 Step -1
                     If emailFound.GetHeaderFieldName(i) = "Received" Then
-                        strLast = emailFound.GetHeaderFieldValue(i).Split(CChar(";"))(1)
+                        strLast = emailFound.GetHeaderFieldValue(i).Split(";"c)(1)
                         Exit For
                     End If
                 Next
@@ -286,15 +285,13 @@ Module MainMod
         End If
     End Sub
     Private Function GetLastRoundTrip() As String
-        Dim retVal As String
         Try
             Dim LogFile As String = Globals.GetLogFile(_sensorID)
             If File.Exists(LogFile) Then
                 Dim Lines() As String = File.ReadAllLines(LogFile)
                 ' Only the first line holds the pending id. An empty file gives an empty array, so
                 ' Lines(0) throws and the catch returns "", which counts as a first run.
-                retVal = Lines(0)
-                Return retVal
+                Return Lines(0)
             End If
         Catch
             Return ""
