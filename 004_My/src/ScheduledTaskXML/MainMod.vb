@@ -214,8 +214,8 @@ Module MainMod
 
         Dim tasks As New List(Of TaskScheduler.IRegisteredTaskCollection)
 
-        For Each _folder In _TaskSubFolders
-            tasks.Add(_folder.GetTasks(TaskListFlags))
+        For Each taskFolder In _TaskSubFolders
+            tasks.Add(taskFolder.GetTasks(TaskListFlags))
         Next
 
 		debugOutput("", True)
@@ -246,11 +246,11 @@ Module MainMod
 
             If objTask Is Nothing Then Throw New ApplicationException(String.Format("Task '{0}' not found on host {1}.", _task, _orgComputer))
             Dim CurrentError As String = ""
-            Dim _ExitCode As Integer = 0
+            Dim exitCode As Integer = 0
 
             If objTask IsNot Nothing Then
                 Try
-                    _ExitCode = objTask.LastTaskResult
+                    exitCode = objTask.LastTaskResult
                 Catch ex As Exception
                     CurrentError = ex.Message
                 End Try
@@ -268,7 +268,7 @@ Module MainMod
             End Select
 
             XML.AddValue("LastRun", CInt((Date.Now - objTask.LastRunTime).TotalSeconds), True, XMLReturn.eUnit.TimeSeconds, "", XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No, XMLReturn.eDecimalMode.NotSet)
-            XML.AddValue("ExitCode", _ExitCode.ToString, True, XMLReturn.eUnit.Count, "", XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No, XMLReturn.eDecimalMode.NotSet)
+            XML.AddValue("ExitCode", exitCode.ToString, True, XMLReturn.eUnit.Count, "", XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No, XMLReturn.eDecimalMode.NotSet)
             XML.SetText(String.Format("{0}:Last run {0} minutes ago.", CInt((Date.Now - objTask.LastRunTime).TotalMinutes)))
             XML.WriteValues()
         End If
@@ -305,11 +305,11 @@ Module MainMod
 
             Dim objTask As Edanmo.TaskScheduler.Task = objTaskCollection.Item(_task)
             Dim CurrentError As String = ""
-            Dim _ExitCode As Integer = 0
+            Dim exitCode As Integer = 0
 
             If objTask IsNot Nothing Then
                 Try
-                    _ExitCode = objTask.ExitCode
+                    exitCode = objTask.ExitCode
                 Catch ex As Exception
                     CurrentError = ex.Message
                 End Try
@@ -323,7 +323,7 @@ Module MainMod
             End Select
 
             XML.AddValue("LastRun", CInt((Date.Now - objTask.LastRunTime).TotalSeconds), True, XMLReturn.eUnit.TimeSeconds, "", XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No, XMLReturn.eDecimalMode.NotSet)
-            XML.AddValue("ExitCode", _ExitCode.ToString, True, XMLReturn.eUnit.Count, "", XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No, XMLReturn.eDecimalMode.NotSet)
+            XML.AddValue("ExitCode", exitCode.ToString, True, XMLReturn.eUnit.Count, "", XMLReturn.eVolumeSize.notset, XMLReturn.eSpeedSize.notset, XMLReturn.eSpeedTime.notset, XMLReturn.eMode.Absolute, XMLReturn.eShowChart.Yes, XMLReturn.eShowTable.Yes, XMLReturn.eWarning.No, XMLReturn.eDecimalMode.NotSet)
             XML.SetText(String.Format("{0}:Last run {0} minutes ago.", CInt((Date.Now - objTask.LastRunTime).TotalMinutes)))
             XML.WriteValues()
             If objTask IsNot Nothing Then objTask.Dispose()
