@@ -145,10 +145,8 @@ Module PrintQueueChecker
     End Sub
 
     Private Function GetPrintServer(ByVal asPrintServer As String) As PrintServer
-        Dim printServer As PrintServer
         Try
-            printServer = New PrintServer(psPrintServer)
-            Return printServer
+            Return New PrintServer(psPrintServer)
         Catch ex As Exception
             ' A COM failure with this HRESULT is rethrown as AccessViolationException naming the
             ' server. Any other failure is rethrown unchanged with its original stack.
@@ -164,22 +162,22 @@ Module PrintQueueChecker
 
     Private Sub ListAllPrintQueues()
 
-        Dim psPrintQueueNames As New List(Of String)
+        Dim loPrintQueueNames As New List(Of String)
 
         For Each pq As PrintQueue In GetPrintServer(psPrintServer).GetPrintQueues()
             ' Backslashes inside queue names become "|", so that "\" can separate the names on one
             ' output line.
-            psPrintQueueNames.Add(pq.Name.Replace("\", "|"))
+            loPrintQueueNames.Add(pq.Name.Replace("\", "|"))
         Next
 
-        Console.WriteLine(String.Join("\", psPrintQueueNames.ToArray()))
+        Console.WriteLine(String.Join("\", loPrintQueueNames.ToArray()))
     End Sub
 
     Private Sub PerformPrintQueueScan()
 
         Dim liJobsOffline As Integer = 0
         Dim lbValidPrintQueue As Boolean = False
-        Dim lbValidPrintQueueName As String = String.Empty
+        Dim lsActiveErrors As String = String.Empty
 
         pbLogger.AddItem("Sc.(59)++Performing Print Queue scan", True)
 
@@ -209,7 +207,7 @@ Module PrintQueueChecker
                     End If
                 Next
 
-                lbValidPrintQueueName = PrintQueueErrors(oPrintQueue)
+                lsActiveErrors = PrintQueueErrors(oPrintQueue)
 
                 ' only scan 1 print queue
                 If pbScanAllPrintQueues = False Then
@@ -226,11 +224,11 @@ Module PrintQueueChecker
         End If
 
 
-        Dim lsErrorText As String = String.Format("There were {0} jobs in Print queue for more than {1} minutes{2}", liJobsOffline, piMinutesOffline, lbValidPrintQueueName)
+        Dim lsErrorText As String = String.Format("There were {0} jobs in Print queue for more than {1} minutes{2}", liJobsOffline, piMinutesOffline, lsActiveErrors)
 
         ' A threshold of 0 keeps the shorter message.
         If piMinutesOffline > 0 Then
-            lsErrorText = String.Format("There were {0} jobs in Print queue for more than {1} minutes in print queue {2}", liJobsOffline, piMinutesOffline, lbValidPrintQueueName)
+            lsErrorText = String.Format("There were {0} jobs in Print queue for more than {1} minutes in print queue {2}", liJobsOffline, piMinutesOffline, lsActiveErrors)
         End If
 
         Dim loResultCode As Reporter.ReportSeverity = Reporter.ReportSeverity.Ok
@@ -249,7 +247,7 @@ Module PrintQueueChecker
     End Sub
 
     Private Function PrintQueueErrors(ByVal oPrintQueue As PrintQueue) As String
-        Dim psErrors As New List(Of String)
+        Dim loErrors As New List(Of String)
         Dim lbError As Boolean = False
 
         For liIndex As Integer = 0 To liErrorCodeLevel.Length - 1
@@ -286,16 +284,16 @@ Module PrintQueueChecker
             ' still listed by name, but the result stays Ok.
             If lbError = True AndAlso liErrorCodeLevel(liIndex) > 0 Then
                 piErrorLevel = Math.Max(piErrorLevel, liErrorCodeLevel(liIndex))
-                psErrors.Add(lsErrorCodes(liIndex))
+                loErrors.Add(lsErrorCodes(liIndex))
             End If
         Next
 
-        If psErrors.Count = 0 Then
+        If loErrors.Count = 0 Then
             Return String.Empty
         End If
 
         ' returns string containing list of active error codes to display
-        Return " Active errors:" + String.Join(", ", psErrors.ToArray)
+        Return " Active errors:" + String.Join(", ", loErrors.ToArray)
     End Function
 
     Private Sub DisplayCommandLineOptions()
