@@ -73,9 +73,9 @@ namespace ResultWriter
             }
 
             {
-                var otext = responseXml.CreateElement("text");
-                otext.InnerText = Message;
-                prtg.AppendChild(otext);
+                var text = responseXml.CreateElement("text");
+                text.InnerText = Message;
+                prtg.AppendChild(text);
             }
 
             // Document structure is complete before saving; anything appended after this is never
