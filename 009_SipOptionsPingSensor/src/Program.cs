@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.Reflection;
+using System.Windows.Forms;
 using SipOptionsPingSensor;
 
 namespace SipOptionsPingSensor
@@ -189,7 +190,7 @@ namespace SipOptionsPingSensor
 
             // For example, version 2.1.5 of the product gives "<description> 2.1.5 - Lordalix".
             string title = string.Format("{0} {1}.{2}.{3} - Lordalix", versionInfo.FileDescription, versionInfo.ProductMajorPart, versionInfo.ProductMinorPart, versionInfo.ProductBuildPart);
-            MessageBox.ShowBox(Message, title);
+            MessageBox.Show(Message, title);
         }
     }
 }

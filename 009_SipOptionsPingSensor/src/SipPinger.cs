@@ -174,8 +174,7 @@ namespace SipOptionsPingSensor
             Byte[] sendBytes = new Byte[4096];
             IPEndPoint RemoteEP = new IPEndPoint(System.Net.IPAddress.Any, 0);
             sendBytes = Encoding.ASCII.GetBytes(command);
-            // The name is inverted: true means a reply arrived before the timeout.
-            bool timeoutElapsed = true;
+            bool replyArrived = true;
             DateTime start = DateTime.Now;
             udpClient.Send(sendBytes, sendBytes.Length);
 
@@ -184,12 +183,12 @@ namespace SipOptionsPingSensor
                 Thread.Sleep(10);
                 if ((DateTime.Now - start).TotalMilliseconds >= this.Timeout)
                 {
-                    timeoutElapsed = false;
+                    replyArrived = false;
                     break;
                 }
             }
 
-            if (timeoutElapsed == true)
+            if (replyArrived)
             {
                 sendBytes = udpClient.Receive(ref RemoteEP);
                 this.Duration = DateTime.Now - start;
