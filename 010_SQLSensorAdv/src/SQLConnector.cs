@@ -349,7 +349,7 @@ namespace SQLSensorAdv
                     return parseValue(((TimeSpan)value).TotalSeconds, ch);
                 case "System.Boolean":
                     this.DebugLog(string.Format("{0}: [Boolean] -> [Integer]", ch.Name));
-                    return parseValue(((bool)value) == true ? 1 : 0, ch);
+                    return parseValue((bool)value ? 1 : 0, ch);
                 case "System.Decimal":
                     this.DebugLog(string.Format("{0}: {1} [Decimal]", ch.Name, value));
                     return parseNumber((decimal)value, ch);
@@ -392,12 +392,10 @@ namespace SQLSensorAdv
                 case "System.Byte[]":
                     this.DebugLog(string.Format("{0}: [Byte[]] -> [String]", ch.Name));
                     // Bytes are decoded as ASCII, so bytes above 127 become '?'.
-                    ASCIIEncoding asciiB = new ASCIIEncoding();
-                    return parseValue(asciiB.GetString((byte[])value), ch);
+                    return parseValue(Encoding.ASCII.GetString((byte[])value), ch);
                 case "System.Char[]":
                     this.DebugLog(string.Format("{0}: [Char[]] -> [String]", ch.Name));
-                    char[] chars = (char[])value;
-                    return parseValue(new string(chars), ch);
+                    return parseValue(new string((char[])value), ch);
             }
             throw new ArgumentException(string.Format("{0}: {1} [{2}] datatype can not be parsed", ch.Name, value, type));
         }
@@ -453,7 +451,7 @@ namespace SQLSensorAdv
 
             checkParam(pars, "dbuser"); checkParam(pars, "dbpass");
 
-            string dUser = (pars["dbuser"].Contains("\\")) ? pars["dbuser"].Substring(0, pars["dbuser"].IndexOf('\\')) : "";
+            string dDomain = (pars["dbuser"].Contains("\\")) ? pars["dbuser"].Substring(0, pars["dbuser"].IndexOf('\\')) : "";
             string dUserNoDomain = (pars["dbuser"].Contains("\\")) ? pars["dbuser"].Substring(pars["dbuser"].IndexOf('\\') + 1) : pars["dbuser"];
             string dPass = pars["dbpass"];
 
@@ -461,11 +459,11 @@ namespace SQLSensorAdv
             WindowsImpersonationContext wCtx = null;
             if (kerberos)
             {
-                this.DebugLog(string.Format("Impersonating '{0}\\{1}'", dUser, dUserNoDomain));
+                this.DebugLog(string.Format("Impersonating '{0}\\{1}'", dDomain, dUserNoDomain));
                 // Interactive logon with the default provider. While impersonating, connections
                 // using integrated security run as this account.
                 if (LogonUser(dUserNoDomain,
-                    dUser, dPass,
+                    dDomain, dPass,
                     2 /*LOGON32_LOGON_INTERACTIVE*/,
                     0 /*LOGON32_PROVIDER_DEFAULT*/,
                         out token))
@@ -480,14 +478,14 @@ namespace SQLSensorAdv
 
             checkParam(pars, "host");
             string host = pars["host"];
-            IDbConnection icon;
-            IDbDataAdapter ida;
+            IDbConnection connection;
+            IDbDataAdapter adapter;
             DbConnectionStringBuilder dcsb;
             switch (st)
             {
                 case ServerType.MSSQL:
                     checkParam(pars, "database");
-                    icon = new SqlConnection();
+                    connection = new SqlConnection();
                     dcsb = new SqlConnectionStringBuilder();
                     SqlConnectionStringBuilder scsb = dcsb as SqlConnectionStringBuilder;
                     scsb.DataSource = host;
@@ -504,10 +502,10 @@ namespace SQLSensorAdv
                     else
                     {
                         // The domain, when given, is put back in front of the name.
-                        scsb.UserID = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        scsb.UserID = (dDomain != string.Empty ? dDomain + "\\" : "") + dUserNoDomain;
                         scsb.Password = dPass;
                     }
-                    ida = new SqlDataAdapter();
+                    adapter = new SqlDataAdapter();
                     break;
 
                 case ServerType.Oracle:
@@ -534,16 +532,16 @@ namespace SQLSensorAdv
                     }
                     else
                     {
-                        ocsb.UserID = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        ocsb.UserID = (dDomain != string.Empty ? dDomain + "\\" : "") + dUserNoDomain;
                         ocsb.Password = dPass;
                     }
-                    icon = new OracleConnection(dcsb.ConnectionString);
-                    ida = new OracleDataAdapter();
+                    connection = new OracleConnection(dcsb.ConnectionString);
+                    adapter = new OracleDataAdapter();
                     break;
 
                 case ServerType.MySQL:
                     checkParam(pars, "database");
-                    icon = new MySqlConnection();
+                    connection = new MySqlConnection();
                     dcsb = new MySqlConnectionStringBuilder();
                     MySqlConnectionStringBuilder mcsb = dcsb as MySqlConnectionStringBuilder;
                     mcsb.Server = host;
@@ -559,16 +557,16 @@ namespace SQLSensorAdv
                     }
                     else
                     {
-                        mcsb.UserID = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        mcsb.UserID = (dDomain != string.Empty ? dDomain + "\\" : "") + dUserNoDomain;
                         mcsb.Password = dPass;
                     }
-                    ida = new MySqlDataAdapter();
+                    adapter = new MySqlDataAdapter();
                     break;
 
                 case ServerType.PostgreSQL:
                     checkParam(pars, "database");
                     checkParam(pars, "sslmode");
-                    icon = new NpgsqlConnection();
+                    connection = new NpgsqlConnection();
                     dcsb = new NpgsqlConnectionStringBuilder();
                     NpgsqlConnectionStringBuilder ncsb = dcsb as NpgsqlConnectionStringBuilder;
                     ncsb.Host = host;
@@ -583,14 +581,14 @@ namespace SQLSensorAdv
 
                     if (!kerberos)
                     {
-                        ncsb.Username = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        ncsb.Username = (dDomain != string.Empty ? dDomain + "\\" : "") + dUserNoDomain;
                         ncsb.Add("Password", dPass);
                     }
-                    ida = new NpgsqlDataAdapter();
+                    adapter = new NpgsqlDataAdapter();
                     break;
 
                 case ServerType.OleDB:
-                    icon = new OleDbConnection();
+                    connection = new OleDbConnection();
                     dcsb = new OleDbConnectionStringBuilder();
                     OleDbConnectionStringBuilder oleDbScsb = dcsb as OleDbConnectionStringBuilder;
                     // Host is the OLE DB data source; the logon is integrated or dbuser and dbpass.
@@ -602,10 +600,10 @@ namespace SQLSensorAdv
                     }
                     else
                     {
-                        oleDbScsb["User ID"] = (dUser != string.Empty ? dUser + "\\" : "") + dUserNoDomain;
+                        oleDbScsb["User ID"] = (dDomain != string.Empty ? dDomain + "\\" : "") + dUserNoDomain;
                         oleDbScsb["Password"] = dPass;
                     }
-                    ida = new OleDbDataAdapter();
+                    adapter = new OleDbDataAdapter();
                     break;
 
                 default:
@@ -613,14 +611,14 @@ namespace SQLSensorAdv
             }
 
             // Set for every type; for Oracle this repeats the string given to the constructor.
-            icon.ConnectionString = dcsb.ConnectionString;
+            connection.ConnectionString = dcsb.ConnectionString;
             // Execution time spans opening, all statements and closing; query time starts only
             // after the connection and any transaction are up.
             DateTime executionStart = DateTime.Now;
             try
             {
                 this.DebugLog(string.Format("Opening Connection to {1} Server '{0}'", host, st));
-                try { icon.Open(); }
+                try { connection.Open(); }
                 catch (Exception ex)
                 {
                     // An Oracle open error mentioning both 32 and 64 is reported as a client
@@ -637,7 +635,7 @@ namespace SQLSensorAdv
                     this.DebugLog("Transaction - Start");
                     // Every command below joins this transaction, so Rollback mode leaves the
                     // database unchanged after the run.
-                    transaction = icon.BeginTransaction();
+                    transaction = connection.BeginTransaction();
                 }
                 else
                 {
@@ -656,20 +654,20 @@ namespace SQLSensorAdv
                     string query = m.Value;
                     this.DebugLog(string.Format("Running Command '{0}'", query));
 
-                    IDbCommand icmd = icon.CreateCommand();
-                    icmd.CommandText = query;
+                    IDbCommand command = connection.CreateCommand();
+                    command.CommandText = query;
 
-                    if (ut != UseTransaction.None) icmd.Transaction = transaction;
+                    if (ut != UseTransaction.None) command.Transaction = transaction;
 
                     // A fresh table per statement; only non-empty results are kept.
                     DataTable dataTable = new DataTable();
                     // if QueryType is PullData and we don't have any DataTable with columns -> execute this query 
                     if (qt == QueryType.PullData && dataTable.Columns.Count == 0)
                     {
-                        ida.SelectCommand = icmd;
+                        adapter.SelectCommand = command;
                         try
                         {
-                            ((DbDataAdapter)ida).Fill(dataTable);
+                            ((DbDataAdapter)adapter).Fill(dataTable);
 
                             // Only tables with at least one column and one row are kept, which is
                             // what lets Run read Rows[0]; their row counts add to Affected Rows.
@@ -701,7 +699,7 @@ namespace SQLSensorAdv
                     {
                         // ExecuteNonQuery returns -1 for statements with no row count, such as
                         // DDL; that counts as 0.
-                        int changedCount = icmd.ExecuteNonQuery();
+                        int changedCount = command.ExecuteNonQuery();
                         if (changedCount < 0) changedCount = 0;
                         this.DebugLog(string.Format("Command completed with {0} affected Rows", changedCount));
                         this._rowsAffected += changedCount;
@@ -727,7 +725,7 @@ namespace SQLSensorAdv
                 this.DebugLog(string.Format("Closing Connection to {1} Server '{0}'", host, st));
                 // Runs even on failure, and before the logon is undone so the connection is closed
                 // as the same account.
-                icon.Close();
+                connection.Close();
                 if (wCtx != null) { wCtx.Undo(); }
 
                 this._executionTime = DateTime.Now - executionStart;
