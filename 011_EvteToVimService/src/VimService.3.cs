@@ -41,391 +41,391 @@ namespace EvteTo.VimService {
         /// <remarks/>
         public event DisableHyperThreadingCompletedEventHandler DisableHyperThreadingCompleted {
             add {
-                DisableHyperThreadingCompletedEventHandler seen = mq, expected;
+                DisableHyperThreadingCompletedEventHandler seen = disableHyperThreadingCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mq, (DisableHyperThreadingCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref disableHyperThreadingCompleted, (DisableHyperThreadingCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                DisableHyperThreadingCompletedEventHandler seen = mq, expected;
+                DisableHyperThreadingCompletedEventHandler seen = disableHyperThreadingCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mq, (DisableHyperThreadingCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref disableHyperThreadingCompleted, (DisableHyperThreadingCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event SearchDatastore_TaskCompletedEventHandler SearchDatastore_TaskCompleted {
             add {
-                SearchDatastore_TaskCompletedEventHandler seen = mr, expected;
+                SearchDatastore_TaskCompletedEventHandler seen = searchDatastore_TaskCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mr, (SearchDatastore_TaskCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref searchDatastore_TaskCompleted, (SearchDatastore_TaskCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                SearchDatastore_TaskCompletedEventHandler seen = mr, expected;
+                SearchDatastore_TaskCompletedEventHandler seen = searchDatastore_TaskCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mr, (SearchDatastore_TaskCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref searchDatastore_TaskCompleted, (SearchDatastore_TaskCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event SearchDatastoreSubFolders_TaskCompletedEventHandler SearchDatastoreSubFolders_TaskCompleted {
             add {
-                SearchDatastoreSubFolders_TaskCompletedEventHandler seen = ms, expected;
+                SearchDatastoreSubFolders_TaskCompletedEventHandler seen = searchDatastoreSubFolders_TaskCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ms, (SearchDatastoreSubFolders_TaskCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref searchDatastoreSubFolders_TaskCompleted, (SearchDatastoreSubFolders_TaskCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                SearchDatastoreSubFolders_TaskCompletedEventHandler seen = ms, expected;
+                SearchDatastoreSubFolders_TaskCompletedEventHandler seen = searchDatastoreSubFolders_TaskCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ms, (SearchDatastoreSubFolders_TaskCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref searchDatastoreSubFolders_TaskCompleted, (SearchDatastoreSubFolders_TaskCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event DeleteFileCompletedEventHandler DeleteFileCompleted {
             add {
-                DeleteFileCompletedEventHandler seen = mt, expected;
+                DeleteFileCompletedEventHandler seen = deleteFileCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mt, (DeleteFileCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref deleteFileCompleted, (DeleteFileCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                DeleteFileCompletedEventHandler seen = mt, expected;
+                DeleteFileCompletedEventHandler seen = deleteFileCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mt, (DeleteFileCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref deleteFileCompleted, (DeleteFileCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event UpdateLocalSwapDatastoreCompletedEventHandler UpdateLocalSwapDatastoreCompleted {
             add {
-                UpdateLocalSwapDatastoreCompletedEventHandler seen = mu, expected;
+                UpdateLocalSwapDatastoreCompletedEventHandler seen = updateLocalSwapDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mu, (UpdateLocalSwapDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref updateLocalSwapDatastoreCompleted, (UpdateLocalSwapDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                UpdateLocalSwapDatastoreCompletedEventHandler seen = mu, expected;
+                UpdateLocalSwapDatastoreCompletedEventHandler seen = updateLocalSwapDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mu, (UpdateLocalSwapDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref updateLocalSwapDatastoreCompleted, (UpdateLocalSwapDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryAvailableDisksForVmfsCompletedEventHandler QueryAvailableDisksForVmfsCompleted {
             add {
-                QueryAvailableDisksForVmfsCompletedEventHandler seen = mv, expected;
+                QueryAvailableDisksForVmfsCompletedEventHandler seen = queryAvailableDisksForVmfsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mv, (QueryAvailableDisksForVmfsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryAvailableDisksForVmfsCompleted, (QueryAvailableDisksForVmfsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryAvailableDisksForVmfsCompletedEventHandler seen = mv, expected;
+                QueryAvailableDisksForVmfsCompletedEventHandler seen = queryAvailableDisksForVmfsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mv, (QueryAvailableDisksForVmfsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryAvailableDisksForVmfsCompleted, (QueryAvailableDisksForVmfsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryVmfsDatastoreCreateOptionsCompletedEventHandler QueryVmfsDatastoreCreateOptionsCompleted {
             add {
-                QueryVmfsDatastoreCreateOptionsCompletedEventHandler seen = mw, expected;
+                QueryVmfsDatastoreCreateOptionsCompletedEventHandler seen = queryVmfsDatastoreCreateOptionsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mw, (QueryVmfsDatastoreCreateOptionsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryVmfsDatastoreCreateOptionsCompleted, (QueryVmfsDatastoreCreateOptionsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryVmfsDatastoreCreateOptionsCompletedEventHandler seen = mw, expected;
+                QueryVmfsDatastoreCreateOptionsCompletedEventHandler seen = queryVmfsDatastoreCreateOptionsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mw, (QueryVmfsDatastoreCreateOptionsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryVmfsDatastoreCreateOptionsCompleted, (QueryVmfsDatastoreCreateOptionsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event CreateVmfsDatastoreCompletedEventHandler CreateVmfsDatastoreCompleted {
             add {
-                CreateVmfsDatastoreCompletedEventHandler seen = mx, expected;
+                CreateVmfsDatastoreCompletedEventHandler seen = createVmfsDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mx, (CreateVmfsDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref createVmfsDatastoreCompleted, (CreateVmfsDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                CreateVmfsDatastoreCompletedEventHandler seen = mx, expected;
+                CreateVmfsDatastoreCompletedEventHandler seen = createVmfsDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mx, (CreateVmfsDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref createVmfsDatastoreCompleted, (CreateVmfsDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryVmfsDatastoreExtendOptionsCompletedEventHandler QueryVmfsDatastoreExtendOptionsCompleted {
             add {
-                QueryVmfsDatastoreExtendOptionsCompletedEventHandler seen = my, expected;
+                QueryVmfsDatastoreExtendOptionsCompletedEventHandler seen = queryVmfsDatastoreExtendOptionsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref my, (QueryVmfsDatastoreExtendOptionsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryVmfsDatastoreExtendOptionsCompleted, (QueryVmfsDatastoreExtendOptionsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryVmfsDatastoreExtendOptionsCompletedEventHandler seen = my, expected;
+                QueryVmfsDatastoreExtendOptionsCompletedEventHandler seen = queryVmfsDatastoreExtendOptionsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref my, (QueryVmfsDatastoreExtendOptionsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryVmfsDatastoreExtendOptionsCompleted, (QueryVmfsDatastoreExtendOptionsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryVmfsDatastoreExpandOptionsCompletedEventHandler QueryVmfsDatastoreExpandOptionsCompleted {
             add {
-                QueryVmfsDatastoreExpandOptionsCompletedEventHandler seen = mz, expected;
+                QueryVmfsDatastoreExpandOptionsCompletedEventHandler seen = queryVmfsDatastoreExpandOptionsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mz, (QueryVmfsDatastoreExpandOptionsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryVmfsDatastoreExpandOptionsCompleted, (QueryVmfsDatastoreExpandOptionsCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryVmfsDatastoreExpandOptionsCompletedEventHandler seen = mz, expected;
+                QueryVmfsDatastoreExpandOptionsCompletedEventHandler seen = queryVmfsDatastoreExpandOptionsCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref mz, (QueryVmfsDatastoreExpandOptionsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryVmfsDatastoreExpandOptionsCompleted, (QueryVmfsDatastoreExpandOptionsCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event ExtendVmfsDatastoreCompletedEventHandler ExtendVmfsDatastoreCompleted {
             add {
-                ExtendVmfsDatastoreCompletedEventHandler seen = na, expected;
+                ExtendVmfsDatastoreCompletedEventHandler seen = extendVmfsDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref na, (ExtendVmfsDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref extendVmfsDatastoreCompleted, (ExtendVmfsDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                ExtendVmfsDatastoreCompletedEventHandler seen = na, expected;
+                ExtendVmfsDatastoreCompletedEventHandler seen = extendVmfsDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref na, (ExtendVmfsDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref extendVmfsDatastoreCompleted, (ExtendVmfsDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event ExpandVmfsDatastoreCompletedEventHandler ExpandVmfsDatastoreCompleted {
             add {
-                ExpandVmfsDatastoreCompletedEventHandler seen = nb, expected;
+                ExpandVmfsDatastoreCompletedEventHandler seen = expandVmfsDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nb, (ExpandVmfsDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref expandVmfsDatastoreCompleted, (ExpandVmfsDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                ExpandVmfsDatastoreCompletedEventHandler seen = nb, expected;
+                ExpandVmfsDatastoreCompletedEventHandler seen = expandVmfsDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nb, (ExpandVmfsDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref expandVmfsDatastoreCompleted, (ExpandVmfsDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event CreateNasDatastoreCompletedEventHandler CreateNasDatastoreCompleted {
             add {
-                CreateNasDatastoreCompletedEventHandler seen = nc, expected;
+                CreateNasDatastoreCompletedEventHandler seen = createNasDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nc, (CreateNasDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref createNasDatastoreCompleted, (CreateNasDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                CreateNasDatastoreCompletedEventHandler seen = nc, expected;
+                CreateNasDatastoreCompletedEventHandler seen = createNasDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nc, (CreateNasDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref createNasDatastoreCompleted, (CreateNasDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event CreateLocalDatastoreCompletedEventHandler CreateLocalDatastoreCompleted {
             add {
-                CreateLocalDatastoreCompletedEventHandler seen = nd, expected;
+                CreateLocalDatastoreCompletedEventHandler seen = createLocalDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nd, (CreateLocalDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref createLocalDatastoreCompleted, (CreateLocalDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                CreateLocalDatastoreCompletedEventHandler seen = nd, expected;
+                CreateLocalDatastoreCompletedEventHandler seen = createLocalDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nd, (CreateLocalDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref createLocalDatastoreCompleted, (CreateLocalDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event RemoveDatastoreCompletedEventHandler RemoveDatastoreCompleted {
             add {
-                RemoveDatastoreCompletedEventHandler seen = ne, expected;
+                RemoveDatastoreCompletedEventHandler seen = removeDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ne, (RemoveDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref removeDatastoreCompleted, (RemoveDatastoreCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                RemoveDatastoreCompletedEventHandler seen = ne, expected;
+                RemoveDatastoreCompletedEventHandler seen = removeDatastoreCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ne, (RemoveDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref removeDatastoreCompleted, (RemoveDatastoreCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event ConfigureDatastorePrincipalCompletedEventHandler ConfigureDatastorePrincipalCompleted {
             add {
-                ConfigureDatastorePrincipalCompletedEventHandler seen = nf, expected;
+                ConfigureDatastorePrincipalCompletedEventHandler seen = configureDatastorePrincipalCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nf, (ConfigureDatastorePrincipalCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref configureDatastorePrincipalCompleted, (ConfigureDatastorePrincipalCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                ConfigureDatastorePrincipalCompletedEventHandler seen = nf, expected;
+                ConfigureDatastorePrincipalCompletedEventHandler seen = configureDatastorePrincipalCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nf, (ConfigureDatastorePrincipalCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref configureDatastorePrincipalCompleted, (ConfigureDatastorePrincipalCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryUnresolvedVmfsVolumesCompletedEventHandler QueryUnresolvedVmfsVolumesCompleted {
             add {
-                QueryUnresolvedVmfsVolumesCompletedEventHandler seen = ng, expected;
+                QueryUnresolvedVmfsVolumesCompletedEventHandler seen = queryUnresolvedVmfsVolumesCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ng, (QueryUnresolvedVmfsVolumesCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryUnresolvedVmfsVolumesCompleted, (QueryUnresolvedVmfsVolumesCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryUnresolvedVmfsVolumesCompletedEventHandler seen = ng, expected;
+                QueryUnresolvedVmfsVolumesCompletedEventHandler seen = queryUnresolvedVmfsVolumesCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ng, (QueryUnresolvedVmfsVolumesCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryUnresolvedVmfsVolumesCompleted, (QueryUnresolvedVmfsVolumesCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler ResignatureUnresolvedVmfsVolume_TaskCompleted {
             add {
-                ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler seen = nh, expected;
+                ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler seen = resignatureUnresolvedVmfsVolume_TaskCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nh, (ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref resignatureUnresolvedVmfsVolume_TaskCompleted, (ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler seen = nh, expected;
+                ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler seen = resignatureUnresolvedVmfsVolume_TaskCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nh, (ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref resignatureUnresolvedVmfsVolume_TaskCompleted, (ResignatureUnresolvedVmfsVolume_TaskCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event UpdateDateTimeConfigCompletedEventHandler UpdateDateTimeConfigCompleted {
             add {
-                UpdateDateTimeConfigCompletedEventHandler seen = ni, expected;
+                UpdateDateTimeConfigCompletedEventHandler seen = updateDateTimeConfigCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ni, (UpdateDateTimeConfigCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref updateDateTimeConfigCompleted, (UpdateDateTimeConfigCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                UpdateDateTimeConfigCompletedEventHandler seen = ni, expected;
+                UpdateDateTimeConfigCompletedEventHandler seen = updateDateTimeConfigCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref ni, (UpdateDateTimeConfigCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref updateDateTimeConfigCompleted, (UpdateDateTimeConfigCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryAvailableTimeZonesCompletedEventHandler QueryAvailableTimeZonesCompleted {
             add {
-                QueryAvailableTimeZonesCompletedEventHandler seen = nj, expected;
+                QueryAvailableTimeZonesCompletedEventHandler seen = queryAvailableTimeZonesCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nj, (QueryAvailableTimeZonesCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryAvailableTimeZonesCompleted, (QueryAvailableTimeZonesCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryAvailableTimeZonesCompletedEventHandler seen = nj, expected;
+                QueryAvailableTimeZonesCompletedEventHandler seen = queryAvailableTimeZonesCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nj, (QueryAvailableTimeZonesCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryAvailableTimeZonesCompleted, (QueryAvailableTimeZonesCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event QueryDateTimeCompletedEventHandler QueryDateTimeCompleted {
             add {
-                QueryDateTimeCompletedEventHandler seen = nk, expected;
+                QueryDateTimeCompletedEventHandler seen = queryDateTimeCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nk, (QueryDateTimeCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryDateTimeCompleted, (QueryDateTimeCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                QueryDateTimeCompletedEventHandler seen = nk, expected;
+                QueryDateTimeCompletedEventHandler seen = queryDateTimeCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nk, (QueryDateTimeCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref queryDateTimeCompleted, (QueryDateTimeCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event UpdateDateTimeCompletedEventHandler UpdateDateTimeCompleted {
             add {
-                UpdateDateTimeCompletedEventHandler seen = nl, expected;
+                UpdateDateTimeCompletedEventHandler seen = updateDateTimeCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nl, (UpdateDateTimeCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref updateDateTimeCompleted, (UpdateDateTimeCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                UpdateDateTimeCompletedEventHandler seen = nl, expected;
+                UpdateDateTimeCompletedEventHandler seen = updateDateTimeCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nl, (UpdateDateTimeCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref updateDateTimeCompleted, (UpdateDateTimeCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }
         /// <remarks/>
         public event RefreshDateTimeSystemCompletedEventHandler RefreshDateTimeSystemCompleted {
             add {
-                RefreshDateTimeSystemCompletedEventHandler seen = nm, expected;
+                RefreshDateTimeSystemCompletedEventHandler seen = refreshDateTimeSystemCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nm, (RefreshDateTimeSystemCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref refreshDateTimeSystemCompleted, (RefreshDateTimeSystemCompletedEventHandler)System.Delegate.Combine(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
             remove {
-                RefreshDateTimeSystemCompletedEventHandler seen = nm, expected;
+                RefreshDateTimeSystemCompletedEventHandler seen = refreshDateTimeSystemCompleted, expected;
                 do {
                     expected = seen;
-                    seen = System.Threading.Interlocked.CompareExchange(ref nm, (RefreshDateTimeSystemCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
+                    seen = System.Threading.Interlocked.CompareExchange(ref refreshDateTimeSystemCompleted, (RefreshDateTimeSystemCompletedEventHandler)System.Delegate.Remove(expected, value), expected);
                 } while (!object.ReferenceEquals(seen, expected));
             }
         }

@@ -8,134 +8,133 @@ namespace EvteTo.VimService {
     public partial class VimService : System.Web.Services.Protocols.SoapHttpClientProtocol {
         /// <remarks/>
         public event QueryAvailablePartitionCompletedEventHandler QueryAvailablePartitionCompleted {
-            // Each event stores its handlers in its own private delegate field, here nn, and only
-            // += and -= on that field are done. Adding or removing touches no other event's list.
-            add { nn += value; }
+            // Each event stores its handlers in its own private delegate field, named after the
+            // event, and only += and -= on that field are done. Adding or removing touches no
+            // other event's list.
+            add { queryAvailablePartitionCompleted += value; }
             // Removing a handler that was never added leaves the list unchanged and throws
             // nothing. If the same handler was added twice, one removal takes off only one copy.
-            remove { nn -= value; }
+            remove { queryAvailablePartitionCompleted -= value; }
         }
         /// <remarks/>
         public event SelectActivePartitionCompletedEventHandler SelectActivePartitionCompleted {
-            add { np += value; }
-            remove { np -= value; }
+            add { selectActivePartitionCompleted += value; }
+            remove { selectActivePartitionCompleted -= value; }
         }
         /// <remarks/>
         public event QueryPartitionCreateOptionsCompletedEventHandler QueryPartitionCreateOptionsCompleted {
-            add { nq += value; }
-            remove { nq -= value; }
+            add { queryPartitionCreateOptionsCompleted += value; }
+            remove { queryPartitionCreateOptionsCompleted -= value; }
         }
         /// <remarks/>
         public event QueryPartitionCreateDescCompletedEventHandler QueryPartitionCreateDescCompleted {
-            add { nr += value; }
-            remove { nr -= value; }
+            add { queryPartitionCreateDescCompleted += value; }
+            remove { queryPartitionCreateDescCompleted -= value; }
         }
         /// <remarks/>
         public event CreateDiagnosticPartitionCompletedEventHandler CreateDiagnosticPartitionCompleted {
-            add { ns += value; }
-            remove { ns -= value; }
+            add { createDiagnosticPartitionCompleted += value; }
+            remove { createDiagnosticPartitionCompleted -= value; }
         }
         /// <remarks/>
         public event EsxAgentHostManagerUpdateConfigCompletedEventHandler EsxAgentHostManagerUpdateConfigCompleted {
-            add { nt += value; }
-            remove { nt -= value; }
+            add { esxAgentHostManagerUpdateConfigCompleted += value; }
+            remove { esxAgentHostManagerUpdateConfigCompleted -= value; }
         }
         /// <remarks/>
         public event UpdateDefaultPolicyCompletedEventHandler UpdateDefaultPolicyCompleted {
-            add { nu += value; }
-            remove { nu -= value; }
+            add { updateDefaultPolicyCompleted += value; }
+            remove { updateDefaultPolicyCompleted -= value; }
         }
         /// <remarks/>
         public event EnableRulesetCompletedEventHandler EnableRulesetCompleted {
-            add { nv += value; }
-            remove { nv -= value; }
+            add { enableRulesetCompleted += value; }
+            remove { enableRulesetCompleted -= value; }
         }
         /// <remarks/>
         public event DisableRulesetCompletedEventHandler DisableRulesetCompleted {
-            add { nw += value; }
-            remove { nw -= value; }
+            add { disableRulesetCompleted += value; }
+            remove { disableRulesetCompleted -= value; }
         }
         /// <remarks/>
         public event UpdateRulesetCompletedEventHandler UpdateRulesetCompleted {
-            // The name letters skip nx, going from nw straight to ny. Keep each event tied to
-            // exactly the field it uses now, so no two events end up sharing one list.
-            add { ny += value; }
-            remove { ny -= value; }
+            add { updateRulesetCompleted += value; }
+            remove { updateRulesetCompleted -= value; }
         }
         /// <remarks/>
         public event RefreshFirewallCompletedEventHandler RefreshFirewallCompleted {
-            add { nz += value; }
-            remove { nz -= value; }
+            add { refreshFirewallCompleted += value; }
+            remove { refreshFirewallCompleted -= value; }
         }
         /// <remarks/>
         public event ResetFirmwareToFactoryDefaultsCompletedEventHandler ResetFirmwareToFactoryDefaultsCompleted {
-            add { oa += value; }
-            remove { oa -= value; }
+            add { resetFirmwareToFactoryDefaultsCompleted += value; }
+            remove { resetFirmwareToFactoryDefaultsCompleted -= value; }
         }
         /// <remarks/>
         public event BackupFirmwareConfigurationCompletedEventHandler BackupFirmwareConfigurationCompleted {
-            add { ob += value; }
-            remove { ob -= value; }
+            add { backupFirmwareConfigurationCompleted += value; }
+            remove { backupFirmwareConfigurationCompleted -= value; }
         }
         /// <remarks/>
         public event QueryFirmwareConfigUploadURLCompletedEventHandler QueryFirmwareConfigUploadURLCompleted {
-            add { oc += value; }
-            remove { oc -= value; }
+            add { queryFirmwareConfigUploadURLCompleted += value; }
+            remove { queryFirmwareConfigUploadURLCompleted -= value; }
         }
         /// <remarks/>
         public event RestoreFirmwareConfigurationCompletedEventHandler RestoreFirmwareConfigurationCompleted {
-            add { od += value; }
-            remove { od -= value; }
+            add { restoreFirmwareConfigurationCompleted += value; }
+            remove { restoreFirmwareConfigurationCompleted -= value; }
         }
         /// <remarks/>
         public event RefreshHealthStatusSystemCompletedEventHandler RefreshHealthStatusSystemCompleted {
-            add { oe += value; }
-            remove { oe -= value; }
+            add { refreshHealthStatusSystemCompleted += value; }
+            remove { refreshHealthStatusSystemCompleted -= value; }
         }
         /// <remarks/>
         public event ResetSystemHealthInfoCompletedEventHandler ResetSystemHealthInfoCompleted {
             // The backing field of is a verbatim name, because "of" is only a contextual keyword
             // in C#. Renaming it means changing both the add and remove accessors.
-            add { of += value; }
-            remove { of -= value; }
+            add { resetSystemHealthInfoCompleted += value; }
+            remove { resetSystemHealthInfoCompleted -= value; }
         }
         /// <remarks/>
         public event HostImageConfigGetAcceptanceCompletedEventHandler HostImageConfigGetAcceptanceCompleted {
-            add { og += value; }
-            remove { og -= value; }
+            add { hostImageConfigGetAcceptanceCompleted += value; }
+            remove { hostImageConfigGetAcceptanceCompleted -= value; }
         }
         /// <remarks/>
         public event HostImageConfigGetProfileCompletedEventHandler HostImageConfigGetProfileCompleted {
-            add { oh += value; }
-            remove { oh -= value; }
+            add { hostImageConfigGetProfileCompleted += value; }
+            remove { hostImageConfigGetProfileCompleted -= value; }
         }
         /// <remarks/>
         public event UpdateHostImageAcceptanceLevelCompletedEventHandler UpdateHostImageAcceptanceLevelCompleted {
-            add { oi += value; }
-            remove { oi -= value; }
+            add { updateHostImageAcceptanceLevelCompleted += value; }
+            remove { updateHostImageAcceptanceLevelCompleted -= value; }
         }
         /// <remarks/>
         public event QueryVnicStatusCompletedEventHandler QueryVnicStatusCompleted {
-            add { oj += value; }
-            remove { oj -= value; }
+            add { queryVnicStatusCompleted += value; }
+            remove { queryVnicStatusCompleted -= value; }
         }
         /// <remarks/>
         public event QueryPnicStatusCompletedEventHandler QueryPnicStatusCompleted {
             // Like every accessor here, this one takes no lock. Subscribing or unsubscribing from
             // several threads at once can lose a handler, because += on a delegate field reads the
             // field, combines and then writes it back.
-            add { ok += value; }
-            remove { ok -= value; }
+            add { queryPnicStatusCompleted += value; }
+            remove { queryPnicStatusCompleted -= value; }
         }
         /// <remarks/>
         public event QueryBoundVnicsCompletedEventHandler QueryBoundVnicsCompleted {
-            add { ol += value; }
-            remove { ol -= value; }
+            add { queryBoundVnicsCompleted += value; }
+            remove { queryBoundVnicsCompleted -= value; }
         }
         /// <remarks/>
         public event QueryCandidateNicsCompletedEventHandler QueryCandidateNicsCompleted {
-            add { om += value; }
-            remove { om -= value; }
+            add { queryCandidateNicsCompleted += value; }
+            remove { queryCandidateNicsCompleted -= value; }
         }
     }
 }

@@ -16,70 +16,70 @@ namespace EvteTo.VimService
         public event StopServiceCompletedEventHandler StopServiceCompleted {
             // Adding the same handler twice puts two entries in the invocation list, and it will
             // be called twice for a single completion.
-            add { qn += value; }
+            add { stopServiceCompleted += value; }
             // Removing a handler that was never added leaves the field unchanged. With duplicate
             // entries, one removal takes out only the last matching entry.
-            remove { qn -= value; }
+            remove { stopServiceCompleted -= value; }
         }
         
         public event RestartServiceCompletedEventHandler RestartServiceCompleted {
-            add { qo += value; }
-            remove { qo -= value; }
+            add { restartServiceCompleted += value; }
+            remove { restartServiceCompleted -= value; }
         }
         
         public event UninstallServiceCompletedEventHandler UninstallServiceCompleted {
-            add { qp += value; }
-            remove { qp -= value; }
+            add { uninstallServiceCompleted += value; }
+            remove { uninstallServiceCompleted -= value; }
         }
         
         public event RefreshServicesCompletedEventHandler RefreshServicesCompleted {
-            add { qq += value; }
-            remove { qq -= value; }
+            add { refreshServicesCompleted += value; }
+            remove { refreshServicesCompleted -= value; }
         }
         
         public event ReconfigureSnmpAgentCompletedEventHandler ReconfigureSnmpAgentCompleted {
-            add { qr += value; }
-            remove { qr -= value; }
+            add { reconfigureSnmpAgentCompleted += value; }
+            remove { reconfigureSnmpAgentCompleted -= value; }
         }
         
         public event SendTestNotificationCompletedEventHandler SendTestNotificationCompleted {
-            add { qs += value; }
-            remove { qs -= value; }
+            add { sendTestNotificationCompleted += value; }
+            remove { sendTestNotificationCompleted -= value; }
         }
         
         public event RetrieveDiskPartitionInfoCompletedEventHandler RetrieveDiskPartitionInfoCompleted {
-            add { qt += value; }
-            remove { qt -= value; }
+            add { retrieveDiskPartitionInfoCompleted += value; }
+            remove { retrieveDiskPartitionInfoCompleted -= value; }
         }
         
         public event ComputeDiskPartitionInfoCompletedEventHandler ComputeDiskPartitionInfoCompleted {
-            add { qu += value; }
-            remove { qu -= value; }
+            add { computeDiskPartitionInfoCompleted += value; }
+            remove { computeDiskPartitionInfoCompleted -= value; }
         }
         
         public event ComputeDiskPartitionInfoForResizeCompletedEventHandler ComputeDiskPartitionInfoForResizeCompleted {
-            add { qv += value; }
-            remove { qv -= value; }
+            add { computeDiskPartitionInfoForResizeCompleted += value; }
+            remove { computeDiskPartitionInfoForResizeCompleted -= value; }
         }
         
         public event UpdateDiskPartitionsCompletedEventHandler UpdateDiskPartitionsCompleted {
-            add { qw += value; }
-            remove { qw -= value; }
+            add { updateDiskPartitionsCompleted += value; }
+            remove { updateDiskPartitionsCompleted -= value; }
         }
         
         public event FormatVmfsCompletedEventHandler FormatVmfsCompleted {
-            add { qx += value; }
-            remove { qx -= value; }
+            add { formatVmfsCompleted += value; }
+            remove { formatVmfsCompleted -= value; }
         }
         
         public event MountVmfsVolumeCompletedEventHandler MountVmfsVolumeCompleted {
-            add { qy += value; }
-            remove { qy -= value; }
+            add { mountVmfsVolumeCompleted += value; }
+            remove { mountVmfsVolumeCompleted -= value; }
         }
         
         public event UnmountVmfsVolumeCompletedEventHandler UnmountVmfsVolumeCompleted {
-            add { qz += value; }
-            remove { qz -= value; }
+            add { unmountVmfsVolumeCompleted += value; }
+            remove { unmountVmfsVolumeCompleted -= value; }
         }
         
         /// <summary>
@@ -88,53 +88,53 @@ namespace EvteTo.VimService
         /// call the handlers of another.
         /// </summary>
         public event RescanVmfsCompletedEventHandler RescanVmfsCompleted {
-            add { ra += value; }
-            remove { ra -= value; }
+            add { rescanVmfsCompleted += value; }
+            remove { rescanVmfsCompleted -= value; }
         }
         
         public event AttachVmfsExtentCompletedEventHandler AttachVmfsExtentCompleted {
-            add { rb += value; }
-            remove { rb -= value; }
+            add { attachVmfsExtentCompleted += value; }
+            remove { attachVmfsExtentCompleted -= value; }
         }
         
         public event ExpandVmfsExtentCompletedEventHandler ExpandVmfsExtentCompleted {
-            add { rc += value; }
-            remove { rc -= value; }
+            add { expandVmfsExtentCompleted += value; }
+            remove { expandVmfsExtentCompleted -= value; }
         }
         
         public event UpgradeVmfsCompletedEventHandler UpgradeVmfsCompleted {
-            add { rd += value; }
-            remove { rd -= value; }
+            add { upgradeVmfsCompleted += value; }
+            remove { upgradeVmfsCompleted -= value; }
         }
         
         public event UpgradeVmLayoutCompletedEventHandler UpgradeVmLayoutCompleted {
-            add { re += value; }
-            remove { re -= value; }
+            add { upgradeVmLayoutCompleted += value; }
+            remove { upgradeVmLayoutCompleted -= value; }
         }
         
         public event QueryUnresolvedVmfsVolumeCompletedEventHandler QueryUnresolvedVmfsVolumeCompleted {
-            add { rf += value; }
-            remove { rf -= value; }
+            add { queryUnresolvedVmfsVolumeCompleted += value; }
+            remove { queryUnresolvedVmfsVolumeCompleted -= value; }
         }
         
         public event ResolveMultipleUnresolvedVmfsVolumesCompletedEventHandler ResolveMultipleUnresolvedVmfsVolumesCompleted {
-            add { rg += value; }
-            remove { rg -= value; }
+            add { resolveMultipleUnresolvedVmfsVolumesCompleted += value; }
+            remove { resolveMultipleUnresolvedVmfsVolumesCompleted -= value; }
         }
         
         public event UnmountForceMountedVmfsVolumeCompletedEventHandler UnmountForceMountedVmfsVolumeCompleted {
-            add { rh += value; }
-            remove { rh -= value; }
+            add { unmountForceMountedVmfsVolumeCompleted += value; }
+            remove { unmountForceMountedVmfsVolumeCompleted -= value; }
         }
         
         public event RescanHbaCompletedEventHandler RescanHbaCompleted {
-            add { ri += value; }
-            remove { ri -= value; }
+            add { rescanHbaCompleted += value; }
+            remove { rescanHbaCompleted -= value; }
         }
         
         public event RescanAllHbaCompletedEventHandler RescanAllHbaCompleted {
-            add { rj += value; }
-            remove { rj -= value; }
+            add { rescanAllHbaCompleted += value; }
+            remove { rescanAllHbaCompleted -= value; }
         }
         
         /// <summary>
@@ -143,8 +143,8 @@ namespace EvteTo.VimService
         /// accessor.
         /// </summary>
         public event UpdateSoftwareInternetScsiEnabledCompletedEventHandler UpdateSoftwareInternetScsiEnabledCompleted {
-            add { rk += value; }
-            remove { rk -= value; }
+            add { updateSoftwareInternetScsiEnabledCompleted += value; }
+            remove { updateSoftwareInternetScsiEnabledCompleted -= value; }
         }
     }
 }

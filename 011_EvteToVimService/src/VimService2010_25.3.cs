@@ -8,155 +8,155 @@ namespace EvteTo.VimService {
         
         /// <remarks/>
         public event UpdateInternetScsiDiscoveryPropertiesCompletedEventHandler UpdateInternetScsiDiscoveryPropertiesCompleted {
-            // The handler is combined into the field rl with +=, so adding the same handler twice
+            // The handler is combined into its field with +=, so adding the same handler twice
             // makes it run twice per completion. Adding null leaves the field as it was.
-            add { rl += value; }
+            add { updateInternetScsiDiscoveryPropertiesCompleted += value; }
             // Removal takes out only the last matching occurrence, so one handler that was added
             // twice still runs once. Removing a handler that was never added, or null, changes
-            // nothing. Removing the last handler sets rl back to null.
-            remove { rl -= value; }
+            // nothing. Removing the last handler sets the field back to null.
+            remove { updateInternetScsiDiscoveryPropertiesCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateInternetScsiAuthenticationPropertiesCompletedEventHandler UpdateInternetScsiAuthenticationPropertiesCompleted {
             // Each event has its own field, so a handler for one operation never receives another
-            // operation's completion. Here that field is rm.
-            add { rm += value; }
-            remove { rm -= value; }
+            // operation's completion.
+            add { updateInternetScsiAuthenticationPropertiesCompleted += value; }
+            remove { updateInternetScsiAuthenticationPropertiesCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateInternetScsiDigestPropertiesCompletedEventHandler UpdateInternetScsiDigestPropertiesCompleted {
-            // Same add and remove rules as UpdateInternetScsiDiscoveryPropertiesCompleted, with rn
-            // as the field.
-            add { rn += value; }
-            remove { rn -= value; }
+            // Same add and remove rules as UpdateInternetScsiDiscoveryPropertiesCompleted, with its
+            // own field.
+            add { updateInternetScsiDigestPropertiesCompleted += value; }
+            remove { updateInternetScsiDigestPropertiesCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateInternetScsiAdvancedOptionsCompletedEventHandler UpdateInternetScsiAdvancedOptionsCompleted {
-            add { ro += value; }
-            remove { ro -= value; }
+            add { updateInternetScsiAdvancedOptionsCompleted += value; }
+            remove { updateInternetScsiAdvancedOptionsCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateInternetScsiIPPropertiesCompletedEventHandler UpdateInternetScsiIPPropertiesCompleted {
-            add { rp += value; }
-            remove { rp -= value; }
+            add { updateInternetScsiIPPropertiesCompleted += value; }
+            remove { updateInternetScsiIPPropertiesCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateInternetScsiNameCompletedEventHandler UpdateInternetScsiNameCompleted {
-            add { rq += value; }
-            remove { rq -= value; }
+            add { updateInternetScsiNameCompleted += value; }
+            remove { updateInternetScsiNameCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateInternetScsiAliasCompletedEventHandler UpdateInternetScsiAliasCompleted {
-            add { rr += value; }
-            remove { rr -= value; }
+            add { updateInternetScsiAliasCompleted += value; }
+            remove { updateInternetScsiAliasCompleted -= value; }
         }
 
         /// <remarks/>
         public event AddInternetScsiSendTargetsCompletedEventHandler AddInternetScsiSendTargetsCompleted {
-            add { rs += value; }
-            remove { rs -= value; }
+            add { addInternetScsiSendTargetsCompleted += value; }
+            remove { addInternetScsiSendTargetsCompleted -= value; }
         }
 
         /// <remarks/>
         public event RemoveInternetScsiSendTargetsCompletedEventHandler RemoveInternetScsiSendTargetsCompleted {
-            add { rt += value; }
-            remove { rt -= value; }
+            add { removeInternetScsiSendTargetsCompleted += value; }
+            remove { removeInternetScsiSendTargetsCompleted -= value; }
         }
 
         /// <remarks/>
         public event AddInternetScsiStaticTargetsCompletedEventHandler AddInternetScsiStaticTargetsCompleted {
-            add { ru += value; }
-            remove { ru -= value; }
+            add { addInternetScsiStaticTargetsCompleted += value; }
+            remove { addInternetScsiStaticTargetsCompleted -= value; }
         }
 
         /// <remarks/>
         public event RemoveInternetScsiStaticTargetsCompletedEventHandler RemoveInternetScsiStaticTargetsCompleted {
-            add { rv += value; }
-            remove { rv -= value; }
+            add { removeInternetScsiStaticTargetsCompleted += value; }
+            remove { removeInternetScsiStaticTargetsCompleted -= value; }
         }
 
         /// <remarks/>
         public event EnableMultipathPathCompletedEventHandler EnableMultipathPathCompleted {
             // EnableMultipathPathCompleted and DisableMultipathPathCompleted use separate fields
-            // (rw and rx), so a handler attached to one is never called for the other.
-            add { rw += value; }
-            remove { rw -= value; }
+            // of their own names, so a handler attached to one is never called for the other.
+            add { enableMultipathPathCompleted += value; }
+            remove { enableMultipathPathCompleted -= value; }
         }
 
         /// <remarks/>
         public event DisableMultipathPathCompletedEventHandler DisableMultipathPathCompleted {
-            add { rx += value; }
-            remove { rx -= value; }
+            add { disableMultipathPathCompleted += value; }
+            remove { disableMultipathPathCompleted -= value; }
         }
 
         /// <remarks/>
         public event SetMultipathLunPolicyCompletedEventHandler SetMultipathLunPolicyCompleted {
-            add { ry += value; }
-            remove { ry -= value; }
+            add { setMultipathLunPolicyCompleted += value; }
+            remove { setMultipathLunPolicyCompleted -= value; }
         }
 
         /// <remarks/>
         public event QueryPathSelectionPolicyOptionsCompletedEventHandler QueryPathSelectionPolicyOptionsCompleted {
-            add { rz += value; }
-            remove { rz -= value; }
+            add { queryPathSelectionPolicyOptionsCompleted += value; }
+            remove { queryPathSelectionPolicyOptionsCompleted -= value; }
         }
 
         /// <remarks/>
         public event QueryStorageArrayTypePolicyOptionsCompletedEventHandler QueryStorageArrayTypePolicyOptionsCompleted {
-            add { sa += value; }
-            remove { sa -= value; }
+            add { queryStorageArrayTypePolicyOptionsCompleted += value; }
+            remove { queryStorageArrayTypePolicyOptionsCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateScsiLunDisplayNameCompletedEventHandler UpdateScsiLunDisplayNameCompleted {
-            add { sb += value; }
-            remove { sb -= value; }
+            add { updateScsiLunDisplayNameCompleted += value; }
+            remove { updateScsiLunDisplayNameCompleted -= value; }
         }
 
         /// <remarks/>
         public event DetachScsiLunCompletedEventHandler DetachScsiLunCompleted {
-            // DetachScsiLunCompleted and AttachScsiLunCompleted likewise keep separate fields (sc
-            // and sd), so each must be subscribed on its own.
-            add { sc += value; }
-            remove { sc -= value; }
+            // DetachScsiLunCompleted and AttachScsiLunCompleted likewise keep separate
+            // fields, so each must be subscribed on its own.
+            add { detachScsiLunCompleted += value; }
+            remove { detachScsiLunCompleted -= value; }
         }
 
         /// <remarks/>
         public event AttachScsiLunCompletedEventHandler AttachScsiLunCompleted {
-            add { sd += value; }
-            remove { sd -= value; }
+            add { attachScsiLunCompleted += value; }
+            remove { attachScsiLunCompleted -= value; }
         }
 
         /// <remarks/>
         public event RefreshStorageSystemCompletedEventHandler RefreshStorageSystemCompleted {
-            add { se += value; }
-            remove { se -= value; }
+            add { refreshStorageSystemCompleted += value; }
+            remove { refreshStorageSystemCompleted -= value; }
         }
 
         /// <remarks/>
         public event DiscoverFcoeHbasCompletedEventHandler DiscoverFcoeHbasCompleted {
-            add { sf += value; }
-            remove { sf -= value; }
+            add { discoverFcoeHbasCompleted += value; }
+            remove { discoverFcoeHbasCompleted -= value; }
         }
 
         /// <remarks/>
         public event MarkForRemovalCompletedEventHandler MarkForRemovalCompleted {
-            add { sg += value; }
-            remove { sg -= value; }
+            add { markForRemovalCompleted += value; }
+            remove { markForRemovalCompleted -= value; }
         }
 
         /// <remarks/>
         public event UpdateIpConfigCompletedEventHandler UpdateIpConfigCompleted {
             // The field sh holds this event's whole handler list; code that reads sh directly sees
             // every subscriber or null.
-            add { sh += value; }
-            remove { sh -= value; }
+            add { updateIpConfigCompleted += value; }
+            remove { updateIpConfigCompleted -= value; }
         }
     }
 }
