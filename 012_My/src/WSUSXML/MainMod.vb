@@ -77,15 +77,14 @@ Module MainMod
     End Sub
 
     Private Sub PreFlichtCheck()
-        Dim updateServer As IUpdateServer = Nothing
         'I see no value in a pre-flight check for now...
         Environment.Exit(0)
     End Sub
 
-    Private Function addchannel(ByVal oldIndex As Integer) As Boolean
+    Private Function addchannel(ByVal index As Integer) As Boolean
         ' -1 includes every index. Any other value includes only the index equal to it.
         If _channel = -1 Then Return True
-        If _channel = oldIndex Then Return True
+        If _channel = index Then Return True
         Return False
     End Function
 
