@@ -10,7 +10,7 @@ namespace CsSensorTests
 {
     public class CSVSensorTests : IDisposable
     {
-        private readonly string Program = Sensor.ProgramPath("001_CSVSensor/src", "CSVSensor.dll", "net10.0");
+        private readonly string Program = Sensor.ProgramPath("CSVSensor", "CSVSensor.dll", "net10.0");
         private readonly string volumes = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "csv-" + Guid.NewGuid().ToString("N"))).FullName;
         private readonly Dictionary<string, string> environment;
 
