@@ -1,6 +1,6 @@
 Public Class FritzTrafficXMLTests
 
-    Private ReadOnly Program As String = Sensor.ProgramPath("002_FritzTrafficXML/src", "FritzTrafficXML.exe")
+    Private ReadOnly Program As String = Sensor.ProgramPath("FritzTrafficXML", "FritzTrafficXML.exe")
 
     <Fact>
     Public Sub ReadsBothCountersFromTheRouter()
