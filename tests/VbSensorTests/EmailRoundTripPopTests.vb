@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class EmailRoundTripPopTests
 
-    Private ReadOnly Program As String = Sensor.ProgramPath("003_EmailRoundTripPop/src", "EmailRoundTripPop.exe")
+    Private ReadOnly Program As String = Sensor.ProgramPath("EmailRoundTripPop", "EmailRoundTripPop.exe")
     Private ReadOnly SensorId As Integer = New Random().Next(1000, 1000000)
 
     Private Function Run(smtpPort As String, ParamArray more As String()) As Tuple(Of Integer, String)
