@@ -2,7 +2,7 @@ Public Class ScheduledTaskXMLTests
     Inherits HostsTests
 
     Public Sub New()
-        MyBase.New(Sensor.ProgramPath("004_My/src", "ScheduledTaskXML.exe"))
+        MyBase.New(Sensor.ProgramPath("ScheduledTaskXML", "ScheduledTaskXML.exe"))
         Machine("localhost", "6.1.7601", "")
         Machine("server5", "5.2.3790", "RemoteRegistry=Running")
         Machine("server7", "6.1.7601", "RemoteRegistry=Stopped")
