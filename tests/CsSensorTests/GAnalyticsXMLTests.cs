@@ -23,7 +23,7 @@ namespace CsSensorTests
         public AnalyticsService()
         {
             // A copy of the program whose settings point at the stand-in.
-            string built = Path.GetDirectoryName(Sensor.ProgramPath("005_GAnalyticsXML/src", "GAnalyticsXML.exe"));
+            string built = Path.GetDirectoryName(Sensor.ProgramPath("GAnalyticsXML", "GAnalyticsXML.exe"));
             foreach (string file in Directory.GetFiles(built))
                 File.Copy(file, Path.Combine(folder, Path.GetFileName(file)));
             Program = Path.Combine(folder, "GAnalyticsXML.exe");
