@@ -2,7 +2,7 @@ Public Class PrintQueueMonitorTests
     Inherits HostsTests
 
     Public Sub New()
-        MyBase.New(Sensor.ProgramPath("007_PrintQueueMonitor/src", "PrintQueueMonitor.exe"))
+        MyBase.New(Sensor.ProgramPath("PrintQueueMonitor", "PrintQueueMonitor.exe"))
         Dim printers = Directory.CreateDirectory(Path.Combine(Hosts, "localhost", "printers")).FullName
         Dim job = Function(name As String, minutes As Integer) String.Format("Job={0}|{1:yyyy-MM-ddTHH:mm:ssZ}", name, Date.UtcNow.AddMinutes(-minutes))
         File.WriteAllLines(Path.Combine(printers, "Office.queue"), {job("Invoice.pdf", 120), job("Letter.docx", 2), job("Report.xlsx", 90), "Faults=IsDoorOpened,IsPaperJammed,NoToner"})
