@@ -7,7 +7,7 @@ namespace CsSensorTests
 {
     public class SipOptionsPingSensorTests : IDisposable
     {
-        private readonly string Program = Sensor.ProgramPath("009_SipOptionsPingSensor/src", "SipOptionsPingSensor.exe");
+        private readonly string Program = Sensor.ProgramPath("SipOptionsPingSensor", "SipOptionsPingSensor.exe");
         private readonly Process gateway = Sensor.Start(Sensor.ProgramPath("stubs/SipGateway", "SipGateway.exe"), new[] { "5067", "alice", "pass=word" });
 
         public SipOptionsPingSensorTests()
