@@ -5,7 +5,7 @@ Public Class WSUSXMLTests
     Private ReadOnly ApiFolder As String = Path.Combine(FileIO.SpecialDirectories.ProgramFiles, "Update Services", "Api")
 
     Public Sub New()
-        MyBase.New(Sensor.ProgramPath("012_My/src", "WSUSXML.exe"))
+        MyBase.New(Sensor.ProgramPath("WSUSXML", "WSUSXML.exe"))
         Directory.CreateDirectory(ApiFolder)
         File.Copy(Sensor.ProgramPath("stubs/Microsoft.UpdateServices.Administration", "Microsoft.UpdateServices.Administration.dll"), Path.Combine(ApiFolder, "Microsoft.UpdateServices.Administration.dll"), True)
         Dim wsus = Directory.CreateDirectory(Path.Combine(Hosts, "localhost", "wsus")).FullName
