@@ -16,7 +16,7 @@ Module Program
     Private bUseSSL As Boolean = False
     Private sSQLServer As String = String.Empty
     Private sSQLDB As String = String.Empty
-    Private iStaleUpdateApprovalType As Integer = -1
+    Private iStatisticIndex As Integer = -1
     Private iDaysToConsiderComputerStale As Integer = 7
 
     <STAThread()>
@@ -106,7 +106,7 @@ Module Program
                         ' With -ly at 0 only statistic 0 is collected.
                         Integer.TryParse(s.Substring(3).TrimStart("="c), iDaysToConsiderComputerStale)
                     Case "-ly", "-ly="
-                        Integer.TryParse(s.Substring(3).TrimStart("="c), iStaleUpdateApprovalType)
+                        Integer.TryParse(s.Substring(3).TrimStart("="c), iStatisticIndex)
                 End Select
 
             End If
@@ -132,8 +132,8 @@ Module Program
 
         ' Statistic numbers run from 0 to 18, and -1 means all of them. Any other value falls back
         ' to collecting everything.
-        If (iStaleUpdateApprovalType < -1 OrElse iStaleUpdateApprovalType > 18) Then
-            iStaleUpdateApprovalType = -1
+        If (iStatisticIndex < -1 OrElse iStatisticIndex > 18) Then
+            iStatisticIndex = -1
         End If
 
         sSQLDB = Notifier.RemoveInvalidFileNameChars(sSQLDB)
@@ -164,39 +164,39 @@ Module Program
 
         End If
 
-        Dim _server As IUpdateServer = AdminProxy.GetUpdateServer(sWSUSserver, bUseSSL, iWSUSPort)
+        Dim updateServer As IUpdateServer = AdminProxy.GetUpdateServer(sWSUSserver, bUseSSL, iWSUSPort)
 
-        Dim _serverstatus As UpdateServerStatus = _server.GetStatus()
+        Dim status As UpdateServerStatus = updateServer.GetStatus()
 
-        Dim computers As ComputerTargetCollection = _server.GetComputerTargets()
-        Dim i As Integer = 0
+        Dim computers As ComputerTargetCollection = updateServer.GetComputerTargets()
+        Dim unreporting As Integer = 0
 
         ' Both counting loops always run, even when -ly selects a statistic that does not use
         ' them. Each one costs calls to the server.
         For Each Computer As IComputerTarget In computers
 
             ' The age is measured against local time on the machine running this tool.
-            Dim d1 As TimeSpan = DateTime.Now - Computer.LastSyncTime
+            Dim sinceLastSync As TimeSpan = DateTime.Now - Computer.LastSyncTime
 
             ' The comparison includes the boundary day. With the default of 7, a computer last
             ' synced exactly 7.0 days ago counts as unreporting.
-            If d1.TotalDays >= iDaysToConsiderComputerStale Then
-                i += 1
+            If sinceLastSync.TotalDays >= iDaysToConsiderComputerStale Then
+                unreporting += 1
             End If
 
         Next
 
-        Dim nai As Integer = 0
+        Dim neverApproved As Integer = 0
 
-        Dim uuS As UpdateScope = New UpdateScope()
+        Dim scope As UpdateScope = New UpdateScope()
         ' This counts updates in this approval state that at least one computer has not installed.
         ' The empty ComputerTargetScope places no limit on which computers are included. The
         ' result is reported as statistic 18.
-        uuS.ApprovedStates = ApprovedStates.HasStaleUpdateApprovals
-        For Each Update As IUpdateSummary In _server.GetSummariesPerUpdate(uuS, New ComputerTargetScope())
+        scope.ApprovedStates = ApprovedStates.HasStaleUpdateApprovals
+        For Each Update As IUpdateSummary In updateServer.GetSummariesPerUpdate(scope, New ComputerTargetScope())
 
             If Update.NotInstalledCount > 0 Then
-                nai += 1
+                neverApproved += 1
             End If
 
         Next
@@ -206,115 +206,115 @@ Module Program
         ' writes only the update-errors element.
         If (ShouldStatBeCollected(1)) Then
 
-            xmlReport.AppendXMLElement("Updates Approved For Installation", CStr(_serverstatus.ApprovedUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates Approved For Installation", CStr(status.ApprovedUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
 
         If (ShouldStatBeCollected(5)) Then
 
-            xmlReport.AppendXMLElement("Xomputers with w Updates Errors", CStr(_serverstatus.ComputerTargetsWithUpdateErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Xomputers with w Updates Errors", CStr(status.ComputerTargetsWithUpdateErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(4)) Then
 
-            xmlReport.AppendXMLElement("Xomputers That Need updates", CStr(_serverstatus.ComputerTargetsNeedingUpdatesCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Xomputers That Need updates", CStr(status.ComputerTargetsNeedingUpdatesCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(0)) Then
 
-            xmlReport.AppendXMLElement(String.Format("Xomputers Unreporting since ({0} Days)", iDaysToConsiderComputerStale), CStr(i), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement(String.Format("Xomputers Unreporting since ({0} Days)", iDaysToConsiderComputerStale), CStr(unreporting), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(3)) Then
 
-            xmlReport.AppendXMLElement("Computers Registered", CStr(_serverstatus.ComputerTargetCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Computers Registered", CStr(status.ComputerTargetCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(2)) Then
 
-            xmlReport.AppendXMLElement("Computers Up to date", CStr(_serverstatus.ComputersUpToDateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Computers Up to date", CStr(status.ComputersUpToDateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(7)) Then
 
-            xmlReport.AppendXMLElement("Declined updates", CStr(_serverstatus.DeclinedUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Declined updates", CStr(status.DeclinedUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(8)) Then
 
-            xmlReport.AppendXMLElement("Expired Updates", CStr(_serverstatus.ExpiredUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Expired Updates", CStr(status.ExpiredUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(6)) Then
 
-            xmlReport.AppendXMLElement("Critical Or Security Updates Not Approved For Install", CStr(_serverstatus.CriticalOrSecurityUpdatesNotApprovedForInstallCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Critical Or Security Updates Not Approved For Install", CStr(status.CriticalOrSecurityUpdatesNotApprovedForInstallCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(9)) Then
 
-            xmlReport.AppendXMLElement("Not Approved Update Count", CStr(_serverstatus.NotApprovedUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Not Approved Update Count", CStr(status.NotApprovedUpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(10)) Then
 
-            xmlReport.AppendXMLElement("Updates", CStr(_serverstatus.UpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates", CStr(status.UpdateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(18)) Then
 
-            xmlReport.AppendXMLElement("Updates Never Approved", CStr(nai), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates Never Approved", CStr(neverApproved), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(11)) Then
 
-            xmlReport.AppendXMLElement("Updates Needed By Computers", CStr(_serverstatus.UpdatesNeededByComputersCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates Needed By Computers", CStr(status.UpdatesNeededByComputersCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(12)) Then
 
-            xmlReport.AppendXMLElement("Updates Needing Files", CStr(_serverstatus.UpdatesNeedingFilesCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates Needing Files", CStr(status.UpdatesNeedingFilesCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(13)) Then
 
-            xmlReport.AppendXMLElement("Updates Up To Date", CStr(_serverstatus.UpdatesUpToDateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates Up To Date", CStr(status.UpdatesUpToDateCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(14)) Then
 
-            xmlReport.AppendXMLElement("Updates With Client Errors", CStr(_serverstatus.UpdatesWithClientErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates With Client Errors", CStr(status.UpdatesWithClientErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
         If (ShouldStatBeCollected(15)) Then
 
-            xmlReport.AppendXMLElement("Updates With Revision Approvals Changed After Update Revision", CStr(_serverstatus.UpdatesWithServerErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates With Revision Approvals Changed After Update Revision", CStr(status.UpdatesWithServerErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(16)) Then
 
-            xmlReport.AppendXMLElement("Updates With Stale Update Approvals", CStr(_serverstatus.UpdatesWithStaleUpdateApprovalsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates With Stale Update Approvals", CStr(status.UpdatesWithStaleUpdateApprovalsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
         If (ShouldStatBeCollected(17)) Then
 
-            xmlReport.AppendXMLElement("Updates With Server Errors", CStr(_serverstatus.UpdatesWithServerErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
+            xmlReport.AppendXMLElement("Updates With Server Errors", CStr(status.UpdatesWithServerErrorsCount), True, ReportWriter.ReportColumn.Count, String.Empty, ReportWriter.ColumnGrouping.notset, ReportWriter.SortMode.notset, ReportWriter.FilterMode.notset, ReportWriter.SizeMode.Absolute, ReportWriter.SpacingMode.Normal, ReportWriter.PaddingMode.Normal, ReportWriter.BorderMode.None, ReportWriter.LayoutMode.Auto)
 
         End If
 
@@ -349,7 +349,7 @@ Module Program
 
         ' -1 is the "all statistics" value, so every check passes. Otherwise exactly one number
         ' matches.
-        If (iStaleUpdateApprovalType = -1 OrElse iStaleUpdateApprovalType = i) Then
+        If (iStatisticIndex = -1 OrElse iStatisticIndex = i) Then
             Return True
         End If
 
