@@ -7,7 +7,7 @@ Imports System.Printing
 ''' </summary>
 Module PrintQueueChecker
 
-    Private pbLogger As StatusLog = New StatusLog()
+    Private poLogger As StatusLog = New StatusLog()
     ''' <summary>
     ''' lsErrorCodes and liErrorCodeLevel are parallel arrays that follow the Case order in
     ''' PrintQueueErrors. Each /EL position maps to the same index, so both arrays need 13 entries
@@ -49,7 +49,7 @@ Module PrintQueueChecker
             End If
 
         Catch ex As Exception
-            Reporter.LogError(ex, pbLogger, False)
+            Reporter.LogError(ex, poLogger, False)
         Finally
             If Not loLogger Is Nothing Then
                 loLogger.EndLog()
@@ -122,7 +122,7 @@ Module PrintQueueChecker
 
         Next
 
-        pbLogger.AddItem(myArgs, New String() {psConnectionString, psLogFile})
+        poLogger.AddItem(myArgs, New String() {psConnectionString, psLogFile})
 
         ' first 2 parameters are must have
         If psPrintServer = String.Empty OrElse psPrintQueue = String.Empty And Not pbListAllPrinters Then
@@ -179,14 +179,14 @@ Module PrintQueueChecker
         Dim lbValidPrintQueue As Boolean = False
         Dim lsActiveErrors As String = String.Empty
 
-        pbLogger.AddItem("Sc.(59)++Performing Print Queue scan", True)
+        poLogger.AddItem("Sc.(59)++Performing Print Queue scan", True)
 
         For Each oPrintQueue As PrintQueue In GetPrintServer(psPrintServer).GetPrintQueues()
-            pbLogger.AddItem(String.Format("Checking item {0}", oPrintQueue.Name), True)
+            poLogger.AddItem(String.Format("Checking item {0}", oPrintQueue.Name), True)
 
             ' The name match ignores case, and only the first matching queue is examined.
             If oPrintQueue.Name.ToLower() = psPrintQueue.ToLower() Then
-                pbLogger.AddItem("   Item is valid print queue", True)
+                poLogger.AddItem("   Item is valid print queue", True)
 
                 ' Refresh can throw exception if the print queue is offline
                 Try
@@ -198,7 +198,7 @@ Module PrintQueueChecker
                 lbValidPrintQueue = True
 
                 For Each oJob As PrintSystemJobInfo In oPrintQueue.GetPrintJobInfoCollection()
-                    pbLogger.AddItem(String.Format("   Job:{0}", oJob.JobName), True)
+                    poLogger.AddItem(String.Format("   Job:{0}", oJob.JobName), True)
                     ' TimeJobSubmitted is converted to local time so it can be compared with
                     ' DateTime.Now.
                     Dim llTimeSubmitted As DateTime = System.TimeZone.CurrentTimeZone.ToLocalTime(oJob.TimeJobSubmitted)
@@ -242,7 +242,7 @@ Module PrintQueueChecker
                 loResultCode = Reporter.ReportSeverity.system_error
         End Select
 
-        Reporter.LogError(liJobsOffline, lsErrorText, loResultCode, False, pbLogger)
+        Reporter.LogError(liJobsOffline, lsErrorText, loResultCode, False, poLogger)
 
     End Sub
 
@@ -310,7 +310,7 @@ Module PrintQueueChecker
         lsOptions.Add("/L will display list of all print queues for the supplied print server and exit")
         lsOptions.Add("/EL=<ValueList> Default 2,2,2,2,2,2,2,2,2,2,2,2,2 (0 = disabled, 1 = log entry only, 2 = Warning, 3 = Error)")
 
-        Reporter.LogError("Sc.(124)++Invalid number of arguments supplied.", lsOptions, pbLogger, "PrintQueueMain.0c")
+        Reporter.LogError("Sc.(124)++Invalid number of arguments supplied.", lsOptions, poLogger, "PrintQueueMain.0c")
     End Sub
 
 End Module
